@@ -1,0 +1,32 @@
+Partial Public MustInherit Class DiveProfile
+    Inherits ObservableObject
+
+    Protected Sub New()
+        ' Created in the base constructor so FirstLevel already exists when derived constructors
+        ' call SetDepth and SetTime.
+        _FirstLevel = New DiveLevel(Me)
+    End Sub
+
+    Public ReadOnly Property DecoTableManager As DecoTableManager
+        Get
+            Return _decotablemanager
+        End Get
+    End Property
+
+    Public ReadOnly Property IsNitroxDive As Boolean
+        Get
+            ' Exact comparison, so 21.5 or NaN count as nitrox.
+            Return Me.OxygenLevel <> 21.0R
+        End Get
+    End Property
+
+    Public ReadOnly Property FirstLevel As DiveLevel
+        Get
+            Return _FirstLevel
+        End Get
+    End Property
+
+    Public MustOverride Property OxygenLevel As Double
+    Public MustOverride Property MultiLevelDive As Boolean
+
+End Class
