@@ -3,6 +3,7 @@ Imports System.Xml
 Module Program
     Sub Main()
         XmlExample()
+        VideoExample.Run()
     End Sub
 
     ' 008: write typed values as XML children and read them back.

@@ -312,7 +312,7 @@ Public Class XmlUtilities
             Dim value As DateTime
             ' Text starting with "ADS" is read as the stamp written above; any other text goes
             ' through DateTime.TryParse with the current culture.
-            If (Not String.IsNullOrWhiteSpace(child.InnerText) AndAlso child.InnerText.Substring(0, 3) = "ADS") Then
+            If (Not String.IsNullOrWhiteSpace(child.InnerText) AndAlso child.InnerText.Length >= 3 AndAlso child.InnerText.Substring(0, 3) = "ADS") Then
                 ' Fewer than seven fields makes the indexing throw, and an out-of-range part such
                 ' as month 0 makes New DateTime throw; both land in the Catch and return the
                 ' default.
@@ -350,7 +350,7 @@ Public Class XmlUtilities
                 Dim child As Xml.XmlNode = GetNode(parentnode, childnodename)
                 If (child IsNot Nothing) Then
                     Dim value As DateTime
-                    If (Not String.IsNullOrWhiteSpace(child.InnerText) AndAlso child.InnerText.Substring(0, 3) = "ADS") Then
+                    If (Not String.IsNullOrWhiteSpace(child.InnerText) AndAlso child.InnerText.Length >= 3 AndAlso child.InnerText.Substring(0, 3) = "ADS") Then
                         Try
                             Dim str() As String = child.InnerText.Split(","c)
                             Dim year As Integer
