@@ -4,6 +4,7 @@ Module Program
     Sub Main()
         XmlExample()
         VideoExample.Run()
+        LicenceExample.Run()
     End Sub
 
     ' 008: write typed values as XML children and read them back.
