@@ -3,6 +3,7 @@ Imports System.Xml
 Module Program
     Sub Main()
         XmlExample()
+        ChartsExample.Run()
         VideoExample.Run()
         LicenceExample.Run()
     End Sub

@@ -79,11 +79,11 @@ Friend Class Axis_Double
         Return 0.00000000001
     End Function
 
-    Friend Property Inverted As Boolean
-    Friend Property Min As Double
-    Friend Property Max As Double
+    Friend Property Inverted As Boolean Implements IAxis.Inverted
+    Friend Property Min As Double Implements IAxis.Min
+    Friend Property Max As Double Implements IAxis.Max
     Private _pxsize As Integer
-    Friend ReadOnly Property PxSize As Integer
+    Friend ReadOnly Property PxSize As Integer Implements IAxis.PxSize
         Get
             Return _pxsize
         End Get

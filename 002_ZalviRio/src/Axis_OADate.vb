@@ -5,11 +5,11 @@
 Friend Class Axis_OADate
     Implements IAxis
 
-    Friend Property Inverted As Boolean
-    Friend Property Min As Double
-    Friend Property Max As Double
+    Friend Property Inverted As Boolean Implements IAxis.Inverted
+    Friend Property Min As Double Implements IAxis.Min
+    Friend Property Max As Double Implements IAxis.Max
     Private pxperunit As Double
-    Friend ReadOnly Property PxSize As Integer
+    Friend ReadOnly Property PxSize As Integer Implements IAxis.PxSize
         Get
             Return _pxsize
         End Get

@@ -215,9 +215,24 @@ Public Class BmpChart
         Render(False)
     End Sub
     Public Sub ZoomCustom() Implements IAxChart.ZoomCustom
-
+        Dim x1 As Double = Double.NaN
+        Dim x2 As Double = Double.NaN
+        Dim y1 As Double = Double.NaN
+        Dim y2 As Double = Double.NaN
+        For Each series As AxSeries In displayedserieslist
+            GetMinMax(series, x1, x2, y1, y2)
+        Next
+        ' Each limit takes its default unless that default is NaN or its Auto flag is set; then it
+        ' follows the data. The defaults are kept exactly, without the 10 % margin.
+        If Double.IsNaN(DefaultXminValue) = False And DefaultXminAuto = False Then x1 = DefaultXminValue
+        If Double.IsNaN(DefaultXmaxValue) = False And DefaultXmaxAuto = False Then x2 = DefaultXmaxValue
+        If Double.IsNaN(DefaultYminValue) = False And DefaultYminAuto = False Then y1 = DefaultYminValue
+        If Double.IsNaN(DefaultYmaxValue) = False And DefaultYmaxAuto = False Then y2 = DefaultYmaxValue
+        fig.AxisSet(x1, x2, y1, y2)
+        Render(False)
     End Sub
-    Private Sub AxisAuto()
+    Private Sub AxisAuto(Optional f As ZalviRio.AxFigure = Nothing)
+        If f Is Nothing Then f = fig
         Dim x1 As Double = Double.NaN
         Dim x2 As Double = Double.NaN
         Dim y1 As Double = Double.NaN
@@ -229,23 +244,23 @@ Public Class BmpChart
         ' set; in that case it follows the data. Y always takes DefaultYminValue and
         ' DefaultYmaxValue here.
         If AxisLocked = False Then
-            fig.AxisSet(x1, x2, y1, y2)
+            f.AxisSet(x1, x2, y1, y2)
         Else '180206
             If Double.IsNaN(DefaultXminValue) = True Or DefaultXminAuto = True Then
                 If Double.IsNaN(DefaultXmaxValue) = True Or DefaultXmaxAuto = True Then
-                    fig.AxisSet(x1, x2, DefaultYminValue, DefaultYmaxValue)
+                    f.AxisSet(x1, x2, DefaultYminValue, DefaultYmaxValue)
                 Else
-                    fig.AxisSet(x1, DefaultXmaxValue, DefaultYminValue, DefaultYmaxValue)
+                    f.AxisSet(x1, DefaultXmaxValue, DefaultYminValue, DefaultYmaxValue)
                 End If
             Else
                 If Double.IsNaN(DefaultXmaxValue) = True Or DefaultXmaxAuto = True Then
-                    fig.AxisSet(DefaultXminValue, x2, DefaultYminValue, DefaultYmaxValue)
+                    f.AxisSet(DefaultXminValue, x2, DefaultYminValue, DefaultYmaxValue)
                 Else
-                    fig.AxisSet(DefaultXminValue, DefaultXmaxValue, DefaultYminValue, DefaultYmaxValue)
+                    f.AxisSet(DefaultXminValue, DefaultXmaxValue, DefaultYminValue, DefaultYmaxValue)
                 End If
             End If
         End If
-        fig.Zoom(Nothing, 0.9)
+        f.Zoom(Nothing, 0.9)
 
     End Sub
     Private Sub GetMinMax(aps As AxSeries, ByRef x1 As Double, ByRef x2 As Double, ByRef y1 As Double, ByRef y2 As Double)
@@ -267,13 +282,13 @@ Public Class BmpChart
         ' A separate figure is drawn so the on-screen figure keeps its size.
         Dim chartfile As ZalviRio.AxFigure = New ZalviRio.AxFigure(False)
         chartfile.Resize(123, 123, isdate)
+        AxisAuto(chartfile)
         chartfile.FrameRedraw()
         For Each series As AxSeries In displayedserieslist
             If series IsNot Nothing = True AndAlso series.Points.Count > 1 = True Then
                 chartfile.DrawLines(series.Points)
             End If
         Next
-        AxisAuto()
         chartfile.Save(filename)
     End Sub
 

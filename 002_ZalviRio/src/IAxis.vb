@@ -6,8 +6,16 @@ Public Interface IAxis
     Sub RecalculateScale()
     Function GetPixel(ByVal unit As Double) As Integer
     Sub Zoom(ByVal zoomFrac As Double)
+    ReadOnly Property Min As Double
+    ReadOnly Property Max As Double
+    ReadOnly Property Inverted As Boolean
+    ReadOnly Property PxSize As Integer
 End Interface
 Public Interface IMouseAxis
     Sub Pan(ByVal xMouseNow As Integer, ByVal yMouseNow As Integer)
     Sub Zoom(ByVal xMouseNow As Integer, ByVal yMouseNow As Integer)
+    ReadOnly Property X1 As Double
+    ReadOnly Property X2 As Double
+    ReadOnly Property Y1 As Double
+    ReadOnly Property Y2 As Double
 End Interface

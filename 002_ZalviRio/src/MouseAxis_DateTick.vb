@@ -11,25 +11,25 @@ Friend Class MouseAxis_DateTick
     Private YMouseStart As Integer
 
     Private _x1 As Int64
-    Friend ReadOnly Property X1 As Double
+    Friend ReadOnly Property X1 As Double Implements IMouseAxis.X1
         Get
             Return _x1
         End Get
     End Property
     Private _x2 As Int64
-    Friend ReadOnly Property X2 As Double
+    Friend ReadOnly Property X2 As Double Implements IMouseAxis.X2
         Get
             Return _x2
         End Get
     End Property
     Private _y1 As Double
-    Friend ReadOnly Property Y1 As Double
+    Friend ReadOnly Property Y1 As Double Implements IMouseAxis.Y1
         Get
             Return _y1
         End Get
     End Property
     Private _y2 As Double
-    Friend ReadOnly Property Y2 As Double
+    Friend ReadOnly Property Y2 As Double Implements IMouseAxis.Y2
         Get
             Return _y2
         End Get

@@ -334,6 +334,8 @@ Public Class WinChart
             Chart.Width = CInt(width)
             Chart.Height = CInt(height)
             Chart.SaveImage(ms, System.Windows.Forms.DataVisualization.Charting.ChartImageFormat.Bmp)
+            ' SaveImage leaves the stream at its end; the decoder reads from the start.
+            ms.Position = 0
             bi.BeginInit()
             ' OnLoad reads the whole stream during EndInit, so the image stays usable after the
             ' stream is disposed.
