@@ -39,7 +39,7 @@ Public Class AxSeries
         End Set
     End Property
 
-    Public Sub AddPoint(x As Double, y As Double, clr As Drawing.Color)
+    Public Sub AddPoint(x As Double, y As Double, Optional clr As Drawing.Color = Nothing)
         Points.Add(New AxPoint(x, y, clr))
         ' A NaN limit is unset, so the first point sets all four.
         If Double.IsNaN(_XMin) OrElse x < _XMin Then _XMin = x
