@@ -4,6 +4,7 @@ Module Program
     Sub Main()
         XmlExample()
         ChartsExample.Run()
+        SensorsExample.Run()
         VideoExample.Run()
         LicenceExample.Run()
     End Sub

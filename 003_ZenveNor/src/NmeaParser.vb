@@ -175,15 +175,15 @@ Public Class NmeaParser
         Dim ChecksumData As Integer
         Checksum = 0
 
-        ' Index 0, the '$', is skipped and the XOR stops four characters from the end, so the
-        ' string must end with '*', two hex digits and one more character. A non-hex pair makes
-        ' ToInt32 throw rather than return False.
-        For Position As Integer = 1 To Data.Length - 5
+        ' Index 0, the '$', is skipped and the XOR stops before the '*', so the string must end
+        ' with '*' and two hex digits, as ParseNmeaPacket leaves it once the line ending is
+        ' stripped. A non-hex pair makes ToInt32 throw rather than return False.
+        For Position As Integer = 1 To Data.Length - 4
             Checksum = Checksum Xor Asc(Data(Position))
         Next
 
         ' 1D = 1101 = 29
-        ChecksumData = System.Convert.ToInt32(Data.Substring(Data.Length - 3, 2), 16)
+        ChecksumData = System.Convert.ToInt32(Data.Substring(Data.Length - 2, 2), 16)
 
         If ChecksumData = Checksum Then
             Return True
@@ -208,6 +208,8 @@ Public Class NmeaParser
         ' to North and East respectively
 
         Dim lines() As String = Data.Split(Environment.NewLine.ToCharArray())
+        ' One NmeaSatellites is carried through the packet, so the GSV sentences of a group add up.
+        Dim New_Satellites As New NmeaSatellites()
         ' Splitting on CR and LF separately leaves an empty entry inside each CRLF; the length
         ' test below skips it.
         For Each D As String In lines
@@ -236,9 +238,6 @@ Public Class NmeaParser
 
                 Case "$GPGSV"
                     ' "GPS Satellites in View", Table 5"
-                    Dim New_Satellites As New NmeaSatellites()
-                    ' Each GSV sentence gets its own new NmeaSatellites, so nothing is carried
-                    ' over from the previous sentence.
                     ParseNmeaSatellites(D, New_Satellites)
                     ret.Add(New_Satellites)
                     Exit Select
@@ -412,13 +411,14 @@ Public Class NmeaParser
                 NmeaSatellites.Satellite = Satellites.Satellite
             Else
                 ' Middles and/or last sentence
-                Dim Size As Integer = NmeaSatellites.Satellite.Length
+                ' A later sentence without its first one starts from an empty array.
+                Dim Size As Integer = If(NmeaSatellites.Satellite Is Nothing, 0, NmeaSatellites.Satellite.Length)
                 Array.Resize(NmeaSatellites.Satellite, Size + Satellites.Satellite.Length)
                 Array.Copy(Satellites.Satellite, 0, NmeaSatellites.Satellite, Size, Satellites.Satellite.Length)
             End If
 
             ' Store current counters
-            NmeaSatellites = Satellites
+            NmeaSatellites.SatellitesCount = NmeaSatellites.Satellite.Length
         End If
     End Sub
     ''' <summary>

@@ -38,7 +38,7 @@ Friend Class PositioningDevice
     Public Property DeviceName As String Implements ISensor.DeviceName
     Public Property Master As SerialHub Implements ISensorBase.Master
     Public ReadOnly Property Address As Integer Implements ISensorBase.Address
-    Public ReadOnly Property Type As SensorTypes = SensorTypes.Undefined Implements ISensorBase.Type
+    Public ReadOnly Property Type As SensorTypes = SensorTypes.NmeaPos Implements ISensorBase.Type
     Public ReadOnly Property Status As DeviceStatus = DeviceStatus.Inactive Implements ISensor.Status
     Public ReadOnly Property ReadingTimeStamp As Date Implements ISensor.ReadingTimeStamp
     Friend Async Function ReadDataAsync() As Task Implements ISensor.ReadDataAsync
@@ -175,6 +175,11 @@ Friend Class PositioningDevice
         ' Create new device of the positioning device type
         Me._Address = -1
         Me._Type = SensorTypes.NmeaPos
+        If String.IsNullOrWhiteSpace(devicename) Then
+            Me.DeviceName = "Device " & address.ToString
+        Else
+            Me.DeviceName = devicename
+        End If
     End Sub
 
 

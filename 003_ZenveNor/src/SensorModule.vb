@@ -21,7 +21,7 @@ Public Module SensorModule
     ''' <summary>
     ''' Addresses in this set create simulated gas analyzers when a dispatcher is available.
     ''' </summary>
-    Private ReadOnly gasanalyzersimulationaddresses As Short() = {-887, -888, -889}
+    Private ReadOnly gasanalyzersimulationaddresses As Short() = {-884, -885, -886}
 
     Private ReadOnly Property positioningdeviceslock As New Object
 
@@ -401,8 +401,8 @@ Public Module SensorModule
         If SerialPort.GetPortNames.Count > 0 Then
             Dim totalscanpercentage As Integer = 0
             ' The weights set each type's share of the progress bar. A type not listed adds
-            ' nothing to the divisor.
-            For Each type_i As SensorTypes In type
+            ' nothing to the divisor. Nothing scans every type, as ListAllSlaves does.
+            For Each type_i As SensorTypes In If(type, [Enum].GetValues(GetType(SensorTypes)))
                 Select Case type_i
                     Case SensorTypes.Analox, SensorTypes.Cygnus, SensorTypes.NmeaPos
                         totalscanpercentage += 1

@@ -283,7 +283,7 @@ Friend Class XmlFile_Sensors
         If (sensortype = SensorTypes.Keller) Then
             Dim p As New Depthmeter(node)
             If p.XmlLoadingFailed Then Return Nothing Else Return p
-        ElseIf sensortype = SensorTypes.SatSystems Then
+        ElseIf sensortype = SensorTypes.SatSystems Or sensortype = SensorTypes.Analox Then
             Dim a As New GasAnalyzer(node)
             If a.XmlLoadingFailed Then Return Nothing Else Return a
         ElseIf sensortype = SensorTypes.NmeaPos Then
