@@ -7,6 +7,7 @@ Module Program
         SensorsExample.Run()
         VideoExample.Run()
         LicenceExample.Run()
+        PlanningExample.Run()
     End Sub
 
     ' 008: write typed values as XML children and read them back.

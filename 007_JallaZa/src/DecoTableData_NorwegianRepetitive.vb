@@ -34,10 +34,18 @@ Friend Class DecoTableData_NorwegianRepetitive
         Catch ex As Exception
             ' A load failure is shown to the user instead of thrown, so construction still
             ' finishes.
-            System.Windows.MessageBox.Show("Unable to load RepetitiveTable from JallaZa.RepetitiveTable_Penality")
+            ShowLoadError()
 
         End Try
 
+    End Sub
+
+    ''' <summary>
+    ''' Kept out of the constructor: a method that names WPF cannot be compiled where WPF is
+    ''' missing, and the constructor must still run there.
+    ''' </summary>
+    Private Sub ShowLoadError()
+        System.Windows.MessageBox.Show("Unable to load RepetitiveTable from JallaZa.RepetitiveTable_Penality")
     End Sub
 
     Friend Sub GetAjustedGroup(ByVal lastdivegroup As String, surfaceinterval As Double, ByRef result As String)

@@ -269,6 +269,7 @@ Public Class DecoTableManager
             Case TableFamily.MT92 : _FamilyDetail = New FamilyDetail_MT92()
             Case TableFamily.Norwegian : _FamilyDetail = New FamilyDetail_Norwegian()
             Case TableFamily.USN : _FamilyDetail = New FamilyDetail_USN()
+            Case TableFamily.TelriNex : _FamilyDetail = New FamilyDetail_TelriNex()
             Case Else
                 If UnitIfUnspecified = DepthUnit.M Or UnitIfUnspecified = DepthUnit.MFW Or UnitIfUnspecified = DepthUnit.MSW Then
                     _FamilyDetail = New FamilyDetail_None_M(UnitIfUnspecified)
@@ -307,7 +308,7 @@ Public Class DecoTableManager
             ' SelectedTable is a member at this point, so the index is valid. FamilyTableFiles
             ' must be ordered in step with FamilyTables.
             Dim i As Integer = FamilyDetail.FamilyTables.IndexOf(SelectedTable)
-            _DivingTableData = New DecoTableData(FamilyDetail.FamilyTableFiles(i), Family)
+            _DivingTableData = New DecoTableData(DirectCast(FamilyDetail, IFamilyTableFiles).FamilyTableFiles(i), Family)
         Else
             _DivingTableData = Nothing
         End If

@@ -4,128 +4,11 @@ Imports ZalviRio
 Imports System.Collections.ObjectModel
 
 ''' <summary>
-''' Defines the basic elements available to compose a dive description.
-''' </summary>
-Public MustInherit Class DiveStep
-    Inherits ObservableObject
-    Implements IXmlObject
-
-    ''' <summary>
-    ''' Protected so derived levels can assign it while building or loading without raising
-    ''' notifications.
-    ''' </summary>
-    Protected _name As String
-    ''' <summary>Description of the dive step.</summary>
-    Public Overridable ReadOnly Property Name As String
-        Get
-            Return _name
-        End Get
-    End Property
-
-
-    Protected _depth As Double = 0.0
-    ''' <summary>Bottom depth for this dive step.</summary>
-    Public Property Depth As Double
-        Get
-            Return _depth
-        End Get
-        Set
-            _depth = Value
-            Me.NotifyPropertyChanged("Depth")
-        End Set
-    End Property
-
-    Protected _time As Double = 0.0
-    ''' <summary>Total time from start of the dive to the end of this dive step.</summary>
-    Public Property Time As Double
-        Get
-            Return _time
-        End Get
-        Set
-            _time = Value
-            Me.NotifyPropertyChanged("Time")
-        End Set
-    End Property
-
-    Private _reached As Date
-    ''' <summary>Estimated time for reaching this dive step.</summary>
-	Public Property Reached As Date
-		Get
-			Return _reached
-		End Get
-		Set
-			_reached = Value
-			Me.NotifyPropertyChanged("Reached")
-		End Set
-	End Property
-
-    Private _left As Date
-    ''' <summary>Estimated time for leaving this dive step.</summary>
-	Public Property Left As Date
-		Get
-			Return _left
-		End Get
-		Set
-			_left = Value
-			Me.NotifyPropertyChanged("Left")
-		End Set
-	End Property
-
-    '''<summary>Ensures the reference to this object cannot be created outside this assembly.</summary>
-    Friend Sub New()
-
-    End Sub
-
-    Public Sub New(name As String, depth As Double, time As Double)
-        MyBase.New()
-        Me._name = name
-        Me._depth = depth
-        ' Fields are set directly, so no change notification is raised during construction.
-        Me._time = time
-    End Sub
-
-#Region "XML support"
-    '''<summary>Reports whether the last loading from XML failed.</summary>
-    Friend ReadOnly Property XmlLoadingFailed As Boolean Implements IXmlObject.XmlLoadingFailed
-    Friend Overridable Function CreateXmlNode(xmlDoc As XmlDocument, nodename As String) As System.Xml.XmlElement Implements IXmlObject.CreateXmlNode
-        Dim node As XmlElement = xmlDoc.CreateElement(nodename)
-        ' Name is overridable, so a DepthLevel writes its depth-derived name, not the stored
-        ' _name.
-        XmlUtilities.AppendChild(xmlDoc, node, Me.Name, "Name")
-        XmlUtilities.AppendChild(xmlDoc, node, Me.Depth, "Depth")
-        XmlUtilities.AppendChild(xmlDoc, node, Me.Time, "Time")
-        XmlUtilities.AppendChild(xmlDoc, node, Me.Reached, "Reached")
-        XmlUtilities.AppendChild(xmlDoc, node, Me.Left, "Left")
-        Return node
-    End Function
-    Protected Overridable Sub LoadFromXmlNode(node As System.Xml.XmlNode) Implements IXmlObject.LoadFromXmlNode
-        ' Reset on every load so the flag reflects only the latest attempt.
-        _XmlLoadingFailed = False
-        If node Is Nothing Then
-            _XmlLoadingFailed = True
-            Exit Sub
-        End If
-
-        Me._name = XmlUtilities.LoadElement_String(node, "Name", Nothing)
-        Me._depth = XmlUtilities.LoadElement_Double(node, "Depth", Double.NaN)
-        Me._time = XmlUtilities.LoadElement_Double(node, "Time", Double.NaN)
-        Me._reached = XmlUtilities.LoadElement_Date(node, "Reached", Date.MinValue)
-        Me._left = XmlUtilities.LoadElement_Date(node, "Left", Date.MinValue)
-
-		' Only a missing name, depth or time marks the load as failed; missing Reached or Left
-		' simply stay at Date.MinValue.
-		If Me._name = Nothing Or Double.IsNaN(Me.Depth) Or Double.IsNaN(Me.Time) Then _XmlLoadingFailed = True
-    End Sub
-#End Region
-
-End Class
-
-''' <summary>
 ''' Defines a level with an ascent time requirement, defining that all the dive work before reaching this level
 '''  should take place within <see cref="DiveStep.Time"/>, leaving "extra" time to reach the depth of this level.
 ''' </summary>
 ''' <remarks>Not intended for final uses. To be elaborated for specific purposes, like with ScheduleEditor_MultiLevel.</remarks>
-Public Class DepthLevel
+Public Class MultiLevel
     Inherits DiveStep
 
     #Region "Check mechanism / parents"
@@ -137,7 +20,7 @@ Public Class DepthLevel
             If parentdive IsNot Nothing Then
                 Return Me.parentdive.ScheduleEditor
             Else
-                Return Me.parentplanning.DefaultEditor
+                Return Me.parentplanning.ScheduleEditor
             End If
         End Get
     End Property
@@ -151,15 +34,15 @@ Public Class DepthLevel
         End Get
     End Property
 
-    Private ReadOnly Property MultiLevelDive_Targets As ReadOnlyCollection(Of DepthLevel)
+    Private ReadOnly Property MultiLevelDive_Targets As ReadOnlyCollection(Of MultiLevel)
         Get
             If Me.parentdive IsNot Nothing Then Return Me.parentdive.MultiLevelDive_Targets
             Return Me.parentplanning.MultiLevelDive_Targets
         End Get
     End Property
 
-    Private parentdive As TrueDive = Nothing
-	Private parentplanning As DivePlanning = Nothing
+    Private parentdive As Dive = Nothing
+	Private parentplanning As Planning = Nothing
 	#End Region
 
 	#Region "members"
@@ -168,6 +51,23 @@ Public Class DepthLevel
     ''' Reports the calculation sub-engine for this depth level.
     ''' </summary>
     Public ReadOnly Property Deco As ScheduleEditor_MultiLevel = New ScheduleEditor_MultiLevel(Me)
+
+    ''' <summary>Table depth value, no-decompression limit and group-N limit found for this level by <see cref="Deco"/>.</summary>
+    Public ReadOnly Property TableDepthVal As Double
+        Get
+            Return Me.Deco.TableDepthVal
+        End Get
+    End Property
+    Public ReadOnly Property NoDLimit As Double
+        Get
+            Return Me.Deco.NoDLimit
+        End Get
+    End Property
+    Public ReadOnly Property NGroupLimit As Double
+        Get
+            Return Me.Deco.NGroupLimit
+        End Get
+    End Property
 
     ''' <summary>
     ''' Reports the Equivalent Air Depth (EAD) for this depth level,
@@ -277,7 +177,7 @@ Public Class DepthLevel
     ''' <param name="d">Depth of this level.</param>
     ''' <param name="bt">Bottom time: time since previous level where actual work can occur.</param>
     ''' <remarks>Work time can be modified at a later moment if required.</remarks>
-    Friend Sub New(dive As TrueDive, d As Double, bt As Double, Optional targettime As Double = Double.NaN)
+    Friend Sub New(dive As Dive, d As Double, bt As Double, Optional targettime As Double = Double.NaN)
 		MyBase.New()
 		Me.parentdive = dive
 		Me._name = "MultiLevel: " & d.ToString("F0") & dive.DecoTableManager.FamilyDetail.DepthUnitStr
@@ -292,7 +192,7 @@ Public Class DepthLevel
 	''' <param name="d">Depth of this level.</param>
 	''' <param name="bt">Bottom time: time since previous level where actual work can occur.</param>
 	''' <param name="targettime">Accumulated time to reach this level from the start of the dive.</param>
-	Friend Sub New(planning As DivePlanning, d As Double, bt As Double, Optional targettime As Double = Double.NaN)
+	Friend Sub New(planning As Planning, d As Double, bt As Double, Optional targettime As Double = Double.NaN)
 		MyBase.New()
 		Me.parentplanning = planning
 		Me._name = "MultiLevel: " & d.ToString("F0") & planning.DecoTableManager.FamilyDetail.DepthUnitStr
@@ -306,7 +206,7 @@ Public Class DepthLevel
 	''' </summary>
 	''' <param name="dive">Dive where the level belongs.</param>
 	''' <param name="node">XML node to load values from.</param>
-	Friend Sub New(dive As TrueDive, node As XmlNode)
+	Friend Sub New(dive As Dive, node As XmlNode)
 		MyBase.New
 		' The parent must be set before loading and computing, as both reach the table manager or
 		' the mix through it.
@@ -320,7 +220,7 @@ Public Class DepthLevel
     ''' </summary>
     ''' <param name="planning">Planning where the level belongs.</param>
     ''' <param name="node">XML node to load values from.</param>
-    Friend Sub New(planning As DivePlanning, node As XmlNode)
+    Friend Sub New(planning As Planning, node As XmlNode)
         MyBase.New
         Me.parentplanning = planning
         Me.LoadFromXmlNode(node)
@@ -328,7 +228,7 @@ Public Class DepthLevel
     End Sub
 #End Region
 
-	Friend Sub UpdateTimeData(nextlvl As DepthLevel)
+	Friend Sub UpdateTimeData(nextlvl As MultiLevel)
 		' Cleared on every call so a warning from an earlier layout does not stay set once the
 		' times fit again.
 		Me._Warning = False
@@ -385,7 +285,7 @@ Public Class DepthLevel
 	End Function
 	Protected Overrides Sub LoadFromXmlNode(node As System.Xml.XmlNode)
 		MyBase.LoadFromXmlNode(node)
-		Me._targettime = XmlUtilities.LoadElement_String(node, "TargetTime", Nothing)
+		Me._targettime = XmlUtilities.LoadElement_Double(node, "TargetTime", Double.NaN)
 	End Sub
 	#End Region
 

@@ -829,6 +829,7 @@ Public Class Dive
 	Private _oxygenlevel As Double = 21.0
 	Private _multileveldive_targets As New List(Of MultiLevel)
 	Private _Planning As DivePlanning
+	Private _SelectedDecoSchedule As DecoSchedule
 	Private _MaxWaterDeltaP As Double
 	Private _DiveTime As Double
 	Private _TotalBottomTime As Double

@@ -28,5 +28,11 @@ Partial Public MustInherit Class DiveProfile
 
     Public MustOverride Property OxygenLevel As Double
     Public MustOverride Property MultiLevelDive As Boolean
+    Public MustOverride ReadOnly Property ScheduleEditor As ScheduleEditor
+    Public MustOverride ReadOnly Property MultiLevelDive_Targets As ObjectModel.ReadOnlyCollection(Of MultiLevel)
+
+    Protected _decotablemanager As DecoTableManager
+    Protected _ScheduleEditor As ScheduleEditor
+    Private _FirstLevel As DiveLevel
 
 End Class

@@ -11,19 +11,28 @@ Public MustInherit Class DiveStep
 
 #Region "Properties"
     Public Overridable ReadOnly Property Name As String
+        Get
+            Return _name
+        End Get
+    End Property
+    ''' <summary>
+    ''' Protected so derived levels can assign it while building or loading without raising
+    ''' notifications.
+    ''' </summary>
+    Protected _name As String
 
     Public ReadOnly Property Depth As Double
         Get
             Return _depth
         End Get
     End Property
-    Private _depth As Double = 0
+    Protected _depth As Double = 0
     Public ReadOnly Property Time As Double
         Get
             Return _time
         End Get
     End Property
-    Private _time As Double = 0
+    Protected _time As Double = 0
     Public Property Reached As DateTime
         Get
             Return _reached

@@ -5,7 +5,7 @@ Imports System.Collections.ObjectModel
 ''' exposed read-only, so one instance never changes.
 ''' </summary>
 Public Class FamilyDetail_DCIEM_Ft
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
 
     Private _DepthUnit As DepthUnit = DepthUnit.FSW
     ''' <summary>
@@ -77,7 +77,7 @@ Public Class FamilyDetail_DCIEM_Ft
     ''' <summary>
     ''' Return Table's file name related to a theoretical family
     ''' </summary>
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             ' Friend and outside IFamilyDetail. These names differ from the metric DCIEM
             ' family only by its "m" suffix.

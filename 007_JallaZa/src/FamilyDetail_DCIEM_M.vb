@@ -5,7 +5,7 @@ Imports System.Collections.ObjectModel
 ''' with the feet family; units, speeds, safety stop depth and file names differ.
 ''' </summary>
 Public Class FamilyDetail_DCIEM_M
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
     Private _DepthUnit As DepthUnit = DepthUnit.MSW
     ''' <summary>
     ''' Initializers run in declaration order and DepthUnit reads _DepthUnit, so _DepthUnit must
@@ -75,7 +75,7 @@ Public Class FamilyDetail_DCIEM_M
     ''' <summary>
     ''' Return Table's file name related to a theoretical family
     ''' </summary>
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             ' Same order as the feet family's files, each name ending in "m".
             Return New List(Of String)({"DCIEM_1m",

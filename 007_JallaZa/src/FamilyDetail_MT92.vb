@@ -2,7 +2,7 @@
 ''' The MT92 family, fixed to metres, with sixteen air and heliox tables.
 ''' </summary>
 Public Class FamilyDetail_MT92
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
 
     ''' <summary>
     ''' VB runs field initializers in declaration order. The next two lines read the DepthUnit
@@ -80,7 +80,7 @@ Public Class FamilyDetail_MT92
         End Get
     End Property
 
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         'https://stackoverflow.com/questions/2695142/net-project-wont-recognize-an-existing-file-older-version-project-c-sh
         Get
             ' File names add the prefix "MT92_", write "/" as "-" and write spaces as "_". For

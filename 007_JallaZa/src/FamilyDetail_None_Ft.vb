@@ -3,7 +3,7 @@
 ''' construction.
 ''' </summary>
 Public Class FamilyDetail_None_Ft
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
     Private _DepthUnit As DepthUnit
     Private _DepthUnitStr As String
     Private _SpeedUnitStr As String
@@ -56,7 +56,7 @@ Public Class FamilyDetail_None_Ft
         End Get
     End Property
 
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             ' A new empty list on every call, because this family lists no table files.
             Return New List(Of String)

@@ -3,7 +3,7 @@
 ''' whose depth unit comes from the caller.
 ''' </summary>
 Public Class FamilyDetail_None_M
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
 
     Private _DepthUnit As DepthUnit
     Private _DepthUnitStr As String
@@ -73,7 +73,7 @@ Public Class FamilyDetail_None_M
     ''' Empty because this family has no table files. Callers get a list with no entries, not
     ''' Nothing.
     ''' </summary>
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             Return New List(Of String)
         End Get

@@ -5,7 +5,7 @@ Imports System.Collections.ObjectModel
 ''' descent.
 ''' </summary>
 Public Class FamilyDetail_Norwegian
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
     Private _DepthUnit As DepthUnit = DepthUnit.M
     ''' <summary>
     ''' Initializers run in declaration order and DepthUnit reads _DepthUnit, so _DepthUnit must
@@ -73,7 +73,7 @@ Public Class FamilyDetail_Norwegian
     ''' <summary>
     ''' Return Table's file name related to a theoretical family
     ''' </summary>
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             Return New List(Of String)({"Norwegian_Air", "Norwegian_SurDO2"})
         End Get

@@ -6,7 +6,7 @@ Imports SelbeTra
 ''' support each option. An empty list means no table in this family supports that option.
 ''' </summary>
 Public Class FamilyDetail_TelriNex
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
 
     Public ReadOnly Property FamilyTables As List(Of String) Implements IFamilyDetail.FamilyTables
         Get
@@ -17,7 +17,7 @@ Public Class FamilyDetail_TelriNex
     ''' Each getter builds a new list, so a caller that changes the returned list does not
     ''' change what the next caller sees.
     ''' </summary>
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             Return New List(Of String) From {"TelriNex_AIR",
                                              "TelriNex_SurD_AIR",
@@ -57,7 +57,7 @@ Public Class FamilyDetail_TelriNex
 
     Public ReadOnly Property MultiLevelAccountedTables As ReadOnlyCollection(Of String) = New ReadOnlyCollection(Of String)(New String() {}) Implements IFamilyDetail.MultiLevelAccountedTables
 
-    Public ReadOnly Property SafetyStopAccountedTables As ReadOnlyCollection(Of String) = New ReadOnlyCollection(Of String)(New String() {}) Implements IFamilyDetail.SafetyStopAccountedTables
+    Public ReadOnly Property SafetyStopAccountedTables As ReadOnlyCollection(Of String) = New ReadOnlyCollection(Of String)(New String() {})
 
     Public ReadOnly Property SafetyStopDepth As Double = 10 Implements IFamilyDetail.SafetyStopDepth
 

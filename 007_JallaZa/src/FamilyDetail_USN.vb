@@ -3,7 +3,7 @@
 ''' table and one treatment table.
 ''' </summary>
 Public Class FamilyDetail_USN
-    Implements IFamilyDetail
+    Implements IFamilyDetail, IFamilyTableFiles
 
     ''' <summary>
     ''' VB runs field initializers in declaration order. The next two lines read the DepthUnit
@@ -64,7 +64,7 @@ Public Class FamilyDetail_USN
         End Get
     End Property
 
-    Friend ReadOnly Property FamilyTableFiles As List(Of String)
+    Friend ReadOnly Property FamilyTableFiles As List(Of String) Implements IFamilyTableFiles.FamilyTableFiles
         Get
             ' These names do not follow a fixed rule from the display names, so each new pair has
             ' to be written out by hand.

@@ -2,7 +2,7 @@ Imports System.Collections.ObjectModel
 
 ''' <summary>
 ''' Read-only description of one table family. FamilyTableFiles is not part of it and stays
-''' Friend on each class.
+''' Friend on each class, reached through IFamilyTableFiles.
 ''' </summary>
 Public Interface IFamilyDetail
     ReadOnly Property FamilyTables As List(Of String)
@@ -37,4 +37,12 @@ Public Interface IFamilyDetail
     ReadOnly Property BTIncrementsAccountedTables As ReadOnlyCollection(Of String)
     ReadOnly Property BTIncrements As Integer
     ReadOnly Property TreatmentTables As ReadOnlyCollection(Of String)
+End Interface
+
+''' <summary>
+''' The table file names of a family, in step with FamilyTables. Friend, so that they stay out of
+''' IFamilyDetail's public surface.
+''' </summary>
+Friend Interface IFamilyTableFiles
+    ReadOnly Property FamilyTableFiles As List(Of String)
 End Interface

@@ -20,7 +20,7 @@ Public MustInherit Class Planning : Inherits DiveProfile
     ''' Within this class, only MultiLevelDive, DefaultEditor_AddLevel and DefaultEditor_RemoveLevel
     ''' change this list; outside callers see it read-only.
     ''' </summary>
-    Protected _default_multileveldive_targets As New List(Of MultiLevel)
+    Friend _default_multileveldive_targets As New List(Of MultiLevel)
 
     ''' <summary>
     ''' The start of both charts. UpdateOutputSeries_CustomMax treats DateTime's zero value as
@@ -38,6 +38,7 @@ Public MustInherit Class Planning : Inherits DiveProfile
             Return _customeditor
         End Get
     End Property
+    Protected _customeditor As CustomScheduleEditor
     ''' <summary>
     ''' The source follows the mode: the custom editor's schedule, or the table schedule after
     ''' adjustment.
@@ -403,10 +404,10 @@ Public MustInherit Class Planning : Inherits DiveProfile
         Dim tend As Date
         Dim tstart As Date = Now
 
-        t = FirstLevel.DescentTime
-        tend = tstart.AddMinutes(FirstLevel.DescentTime)
-        t += FirstLevel.WorkTime
-        tend = tend.AddMinutes(FirstLevel.WorkTime)
+        ' The custom schedule's table bottom time counts from leaving the surface, as in the custom
+        ' charts, so it covers both the descent and the work.
+        t = FirstLevelBottomTime
+        tend = tstart.AddMinutes(FirstLevelBottomTime)
 
         Dim lastdepth As Double = FirstLevelDepth
         Dim lastenddate As Date = tend

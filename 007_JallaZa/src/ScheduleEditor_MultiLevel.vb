@@ -69,7 +69,9 @@ Partial Public Class ScheduleEditor_MultiLevel
         End Get
     End Property
 
-    Friend Sub New(dl As DepthLevel)
+    Private level As MultiLevel
+
+    Friend Sub New(dl As MultiLevel)
         level = dl
     End Sub
 
