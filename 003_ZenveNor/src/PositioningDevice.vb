@@ -23,6 +23,8 @@ Friend Class PositioningDevice
             DeviceName = XmlUtilities.LoadElement_String(node, {"DeviceName", "Name"}, Nothing)
             ' Address is read-only, so it is set through its backing field.
             Me._Address = XmlUtilities.LoadElement_Integer(node, "Address", 0)
+            ' Only NmeaPos elements are loaded as positioning devices.
+            Me._Type = SensorTypes.NmeaPos
             ' String comparison with Nothing in VB also matches an empty string, so a blank ID or
             ' name fails the load just like a missing one. A missing Address loads as 0 and fails
             ' too.
@@ -38,7 +40,7 @@ Friend Class PositioningDevice
     Public Property DeviceName As String Implements ISensor.DeviceName
     Public Property Master As SerialHub Implements ISensorBase.Master
     Public ReadOnly Property Address As Integer Implements ISensorBase.Address
-    Public ReadOnly Property Type As SensorTypes = SensorTypes.NmeaPos Implements ISensorBase.Type
+    Public ReadOnly Property Type As SensorTypes = SensorTypes.Undefined Implements ISensorBase.Type
     Public ReadOnly Property Status As DeviceStatus = DeviceStatus.Inactive Implements ISensor.Status
     Public ReadOnly Property ReadingTimeStamp As Date Implements ISensor.ReadingTimeStamp
     Friend Async Function ReadDataAsync() As Task Implements ISensor.ReadDataAsync

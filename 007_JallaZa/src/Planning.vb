@@ -405,7 +405,9 @@ Public MustInherit Class Planning : Inherits DiveProfile
         Dim tstart As Date = Now
 
         ' The custom schedule's table bottom time counts from leaving the surface, as in the custom
-        ' charts, so it covers both the descent and the work.
+        ' charts, so it covers both the descent and the work. Without a custom row there is no dive
+        ' time (and NaN minutes cannot be added to a date).
+        If Double.IsNaN(FirstLevelBottomTime) Then Return Double.NaN
         t = FirstLevelBottomTime
         tend = tstart.AddMinutes(FirstLevelBottomTime)
 

@@ -119,7 +119,8 @@ Public Class ScheduleEditor
 
 #Region "Data"
     ' Bracket of the last lookups: a new EAD inside (lowerdepth, TableDepthVal] or a new effective
-    ' bottom time inside (lowerbt, TableBottomTimeVal) reuses the row. NaN forces a lookup.
+    ' bottom time inside (lowerbt, TableBottomTimeVal), each plus the family margin as in the
+    ' lookups, reuses the row. NaN forces a lookup.
     Private lowerdepth As Double = Double.NaN
     Private lowerbt As Double = Double.NaN
     ' NoDLimit1 of the first level, kept because a bottom time error resets the schedule.
@@ -203,8 +204,9 @@ Public Class ScheduleEditor
         End If
 
         Dim calculationneeded As Boolean = True
+        Dim lookupdepth As Double = ead + tablemanager.FamilyDetail.ScheduleDepthMargin
         If Not Double.IsNaN(lowerdepth) AndAlso Not Double.IsNaN(FirstLevelSchedule.TableDepthVal) AndAlso
-            lowerdepth < ead AndAlso ead <= FirstLevelSchedule.TableDepthVal Then
+            lowerdepth < lookupdepth AndAlso lookupdepth <= FirstLevelSchedule.TableDepthVal Then
             calculationneeded = False
         End If
         calculationneeded = calculationneeded Or forceupdate
@@ -261,8 +263,9 @@ Public Class ScheduleEditor
         NotifyPropertyChanged("EffectiveBottomTime")
 
         Dim calculationneeded As Boolean = True
+        Dim lookupbt As Double = EffectiveBottomTime + tablemanager.FamilyDetail.ScheduleBottomTimeMargin
         If Not Double.IsNaN(lowerbt) AndAlso Not Double.IsNaN(FirstLevelSchedule.TableBottomTimeVal) AndAlso
-            lowerbt < EffectiveBottomTime AndAlso EffectiveBottomTime < FirstLevelSchedule.TableBottomTimeVal Then
+            lowerbt < lookupbt AndAlso lookupbt < FirstLevelSchedule.TableBottomTimeVal Then
             calculationneeded = False
         End If
 

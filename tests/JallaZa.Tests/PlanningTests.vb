@@ -79,6 +79,13 @@ Public Class PlanningTests
         Assert.Equal(18.354, p.FirstLevel.EquivalentAirDepth, 3)
         Assert.True(p.IsNitroxDive)
         Assert.Equal("21/25", p.SelectedDecoSchedule.Name)
+
+        ' A family margin (TelriNex: 4 ft on depth and time) also applies to the cached bracket.
+        Dim t As New PlanningTemplate(TableFamily.TelriNex, DepthUnit.Ft, "", 27, 10)
+        Assert.Equal("50/20", t.SelectedDecoSchedule.Name)
+        t.DefaultEditor_ChangeDepth(48)
+        t.DefaultEditor_ChangeBT(18)
+        Assert.Equal("70/25", t.SelectedDecoSchedule.Name)
     End Sub
 
     <Fact>
@@ -157,6 +164,7 @@ Public Class PlanningTests
         Assert.Equal(27.1, p.GetDiveTime(), 6)
         p.CustomEditor.Depth = 40
         Assert.True(Double.IsNaN(p.SelectedDecoSchedule.TableDepthVal))
+        Assert.True(Double.IsNaN(p.GetDiveTime()))
 
         p.CustomIsSelected = False
         Assert.Equal("30/20", p.SelectedDecoSchedule.Name)

@@ -34,6 +34,8 @@ Public Class ChartTests
         Dim ax As New Axis_Double(0, 10, False, 500)
         Assert.Equal({"0", "2.5", "5", "7.5", "10"}, ax.TicksMain.Select(Function(t) t.Label))
         Assert.Equal({0, 125, 250, 375, 500}, ax.TicksMain.Select(Function(t) t.PosPixel))
+        ' Labels keep the digits that tell near ticks apart.
+        Assert.Equal({"1000000", "1000000.25", "1000000.5", "1000000.75", "1000001"}, New Axis_Double(1000000, 1000001, False, 300).TicksMain.Select(Function(t) t.Label))
         ' Inverted, as a Y axis on screen: the largest value is at pixel 0.
         Dim y As New Axis_Double(0, 10, True, 500)
         Assert.Equal(0, y.GetPixel(10))
@@ -71,6 +73,10 @@ Public Class ChartTests
         Assert.Equal(500 / Math.Sqrt(10), (m.X2 - m.X1) / TimeSpan.TicksPerSecond, 3)
         Assert.Equal(250.0, ((m.X1 + m.X2) / 2 - T0.Ticks) / TimeSpan.TicksPerSecond, 3)
         Assert.Equal({0.0, 100.0}, {m.Y1, m.Y2})
+        ' A Double X axis (a chart without dates) pans in fractions: 50 px right on 0 to 10 over 500 px.
+        Dim d As New MouseAxis_Double(New Axis_Double(0, 10, False, 500), y, 100, 100)
+        d.Pan(150, 100)
+        Assert.Equal({-1.0, 9.0}, {d.X1, d.X2})
     End Sub
 
     Private Shared Function Line(y1 As Double, y2 As Double, clr As Color) As AxSeries
