@@ -102,9 +102,6 @@ Public Class CustomScheduleEditor
                 If outofrange Then
                     DecoSchedule.ResetDecoSchedule(False)
                 Else
-                    DecoSchedule.TableBottomTime = tablebt
-                    DecoSchedule.TableBottomTimeVal = tablebtval
-                    DecoSchedule.RepetitionGroup = data.GetScheduleGroup(tabledepth, tablebt)
                     DecoSchedule.NoDLimit1 = data.GetNoDLimit(tabledepth, 0)
                     DecoSchedule.NoDLimit2 = Double.NaN
                     data.FillSchedule(tabledepth, tablebt, DecoSchedule)

@@ -130,9 +130,9 @@ Friend Class DecoTableData
     End Function
 
     ''' <summary>
-    ''' Replaces the target's steps with copies of the row's stops and sets its three flags. An
-    ''' unknown row leaves no steps and the flags False. Table keys, group and limits are not set
-    ''' here, and no change is notified.
+    ''' Replaces the target's steps with copies of the row's stops and sets its table keys, group
+    ''' and three flags. An unknown row leaves no steps, the flags False and the keys as they were.
+    ''' Limits are not set here, and no steps change is notified.
     ''' </summary>
     Friend Sub FillSchedule(ByVal tabledepth As String, ByVal tablebt As String, ByVal target As DecoSchedule)
         Dim row As DecoSchedule = FindRow(tabledepth, tablebt)
@@ -146,6 +146,11 @@ Friend Class DecoTableData
         For Each st As DecoStep In row.Steps
             target.Steps.Add(DecoStep.CopyStep(st))
         Next
+        target.TableDepth = row.TableDepth
+        target.TableDepthVal = row.TableDepthVal
+        target.TableBottomTime = row.TableBottomTime
+        target.TableBottomTimeVal = row.TableBottomTimeVal
+        target.RepetitionGroup = row.RepetitionGroup
         target.BottomTimeRestriction = row.BottomTimeRestriction
         target.ShouldBeAvoided = row.ShouldBeAvoided
         target.IsStrenuous = row.IsStrenuous

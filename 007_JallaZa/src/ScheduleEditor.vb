@@ -282,9 +282,6 @@ Public Class ScheduleEditor
                 Exit Sub
             End If
             lowerbt = lowerbound
-            FirstLevelSchedule.TableBottomTime = tablebt
-            FirstLevelSchedule.TableBottomTimeVal = tablebtval
-            FirstLevelSchedule.RepetitionGroup = data.GetScheduleGroup(tabledepth, tablebt)
             data.FillSchedule(tabledepth, tablebt, FirstLevelSchedule)
             FirstLevelSchedule.NotifyDecoStepsChange()
         End If
@@ -356,11 +353,6 @@ Public Class ScheduleEditor
             ' of the levels before it.
             Dim lastlevel As ScheduleEditor_MultiLevel = _validlevels.Last.Deco
             OutputSchedule.ResetDecoSchedule(True)
-            OutputSchedule.TableDepth = lastlevel.TableDepth
-            OutputSchedule.TableDepthVal = lastlevel.TableDepthVal
-            OutputSchedule.TableBottomTime = lastlevel.TableBottomTime
-            OutputSchedule.TableBottomTimeVal = lastlevel.TableBottomTimeVal
-            OutputSchedule.RepetitionGroup = lastlevel.RepetitionGroup
             OutputSchedule.NoDLimit1 = lastlevel.NoDLimit
             data.FillSchedule(lastlevel.TableDepth, lastlevel.TableBottomTime, OutputSchedule)
             OutputSchedule.NotifyDecoStepsChange()
@@ -404,9 +396,6 @@ Public Class ScheduleEditor
             Dim nextbt As String = ""
             Dim nextbtval As Double = Double.NaN
             If rows > 0 AndAlso data.GetNextScheduleBottomTime(adj.TableDepth, adj.TableBottomTime, rows, nextbt, nextbtval) Then
-                adj.TableBottomTime = nextbt
-                adj.TableBottomTimeVal = nextbtval
-                adj.RepetitionGroup = data.GetScheduleGroup(adj.TableDepth, nextbt)
                 data.FillSchedule(adj.TableDepth, nextbt, adj)
             End If
         ElseIf total >= 4 Then
