@@ -32,10 +32,10 @@ Friend Class Axis_Double
         If targetTickCount > 0 Then
             Dim tickDivision As Double = RoundNumberNear(Span / targetTickCount, major)
             ' Sentinel so the first pixel always starts a new tick.
-            Dim lastTickN As Integer = 123456789
+            Dim lastTickN As Int64 = 123456789
             For px = 0 To PxSize - 1
                 Dim unit = px * UnitsPerPx + Min
-                Dim tickN As Integer = CInt(unit / tickDivision)
+                Dim tickN As Int64 = CLng(unit / tickDivision)
                 If tickN = lastTickN Then Continue For
                 lastTickN = tickN
                 Dim unitRound As Double = CLng(unit / tickDivision) * tickDivision

@@ -59,9 +59,9 @@ Friend Class Axis_OADate
         End If
 
     End Sub
-    Private Function GenerateTicks(targetTickCount As Integer, major As Boolean) As Tick_DateTick()
+    Private Function GenerateTicks(targetTickCount As Integer, major As Boolean) As Tick_OADate()
 
-        Dim ticklist As New List(Of Tick_DateTick)
+        Dim ticklist As New List(Of Tick_OADate)
 
         If targetTickCount <= 0 Then
             Return ticklist.ToArray
@@ -75,9 +75,9 @@ Friend Class Axis_OADate
         For i = 0 To PxSize - 1
             Dim unit As Double = (i * UnitsPerPx) + Min
             Dim val As Double
-            ' This quotient is not rounded, so the skip fires only when two pixels give exactly
-            ' the same quotient.
-            val = unit / tickPeriod
+            ' Rounded to a whole period, so later pixels in the same bucket are skipped and each
+            ' multiple of tickPeriod is checked once.
+            val = CLng(unit / tickPeriod)
             If val = lastval Then
                 Continue For
             End If
@@ -87,8 +87,7 @@ Friend Class Axis_OADate
             'get the date tick closest to the one we're looking at:
             Dim dticks As Double = CLng(unit / tickPeriod) * tickPeriod
             If ((dticks > Min) AndAlso (dticks < Max)) Then
-                ' dticks and Span are converted to Int64 for the Tick_DateTick constructor.
-                Dim tick As New Tick_DateTick(dticks, GetPixel(dticks), Span)
+                Dim tick As New Tick_OADate(dticks, GetPixel(dticks), Span)
                 ticklist.Add(tick)
             End If
         Next

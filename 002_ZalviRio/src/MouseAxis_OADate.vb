@@ -1,15 +1,15 @@
 Friend Class MouseAxis_OADate
     Implements IMouseAxis
 
-    Private XAxStart As Axis_DateTick
+    Private XAxStart As Axis_OADate
     Private YAxStart As Axis_Double
     Private XMouseStart As Integer
     Private YMouseStart As Integer
 
     Friend Sub New(xAxis As IAxis, yAxis As Axis_Double, mouseX As Integer, mouseY As Integer)
-        ' The axes are copied at drag start, so every move is measured from the same bounds. CLng
-        ' rounds the X bounds to whole numbers.
-        XAxStart = New Axis_DateTick(CLng(xAxis.Min), CLng(xAxis.Max), xAxis.Inverted, xAxis.PxSize)
+        ' The axes are copied at drag start, so every move is measured from the same bounds. The X
+        ' bounds keep their fractions of a day.
+        XAxStart = New Axis_OADate(xAxis.Min, xAxis.Max, xAxis.Inverted, xAxis.PxSize)
         YAxStart = New Axis_Double(yAxis.Min, yAxis.Max, yAxis.Inverted, yAxis.PxSize)
         XMouseStart = mouseX
         YMouseStart = mouseY

@@ -75,7 +75,8 @@ Public Class WinChart
     End Property
     Public Property LabelTitle As String Implements IAxChart.LabelTitle
         Get
-            ' The setter leaves exactly one title, so index 0 holds it.
+            ' The setter leaves exactly one title, so index 0 holds it; before any set there is none.
+            If Me.Chart.Titles.Count = 0 Then Return ""
             Return Me.Chart.Titles(0).Text
         End Get
         Set(value As String)
@@ -127,6 +128,8 @@ Public Class WinChart
     Private Sub SeriesNewData(sender As Object, e As EventArgs)
         If TypeOf sender Is AxSeries Then
             Dim s As AxSeries = sender
+            ' Points on a displayed series end the blank chart, so the placeholder goes.
+            If Me.TestIfBlankChart = 0 AndAlso Me.Chart.Series.Contains(Me.defaultseries) Then Me.Chart.Series.Remove(Me.defaultseries)
             If s Is Me.zoomedseries Then
                 If s.CompressedSeries.Points.Count > 0 Then 'keep current zoom
                     Me.Zoom(s.XMin, s.XMax, s.YMin, s.YMax, True)
@@ -186,12 +189,12 @@ Public Class WinChart
         If Me.SeriesList.Contains(series) AndAlso Me.Chart.Series.Contains(series.CompressedSeries) Then
             Me.Chart.Series.Remove(series.CompressedSeries)
         End If
+        ' Hiding the zoomed series drops the target so the axes fall back to auto.
+        If series Is Me.zoomedseries Then Me.zoomedseries = Nothing
         If Not Me.TestIfBlankChart = 0 Then
             Me.ApplyBlankChart()
         Else
             If Me.Chart.Series.Contains(Me.defaultseries) Then Me.Chart.Series.Remove(defaultseries)
-            ' Hiding the zoomed series drops the target so the axes fall back to auto.
-            If series Is Me.zoomedseries Then Me.zoomedseries = Nothing
             If Me.zoomedseries Is Nothing And Me.customzoom = False Then
                 Me.ZoomAuto()
             End If
@@ -241,7 +244,8 @@ Public Class WinChart
             Me.Zoom(x1, x2, y1, y2, True)
         Else
             ' No points yet: a one-minute window from now and Y of -1 to 1.
-            Me.Zoom(Now.ToOADate, Now.ToOADate, -1, 1, True)
+            Dim nowoa As Double = Now.ToOADate
+            Me.Zoom(nowoa, nowoa, -1, 1, True)
         End If
     End Sub
     Public Sub ZoomAuto() Implements IAxChart.ZoomAuto

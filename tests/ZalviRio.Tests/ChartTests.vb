@@ -40,6 +40,8 @@ Public Class ChartTests
         Dim y As New Axis_Double(0, 10, True, 500)
         Assert.Equal(0, y.GetPixel(10))
         Assert.Equal(500, y.GetPixel(0))
+        ' Large values, small span: the tick count from zero passes the Int32 range.
+        Assert.Equal({"10000000000", "10000000002.5", "10000000005", "10000000007.5", "10000000010"}, New Axis_Double(10000000000.0, 10000000010.0, False, 500).TicksMain.Select(Function(t) t.Label))
     End Sub
 
     <Fact>
@@ -54,6 +56,11 @@ Public Class ChartTests
         Next
         Dim days As New Axis_DateTick(T0.Ticks, T0.AddDays(3).Ticks, False, 500)
         Assert.All(days.TicksMain, Sub(t) Date.ParseExact(t.Label, "MM/dd HH:mm:ss", Nothing))
+        ' OLE dates over sixty days: the one 50-day tick spans hundreds of pixels, is given once
+        ' and shows its date.
+        Dim oa As New Axis_OADate(T0.ToOADate, T0.AddDays(60).ToOADate, False, 500)
+        Dim tick = Math.Ceiling(T0.ToOADate / 50) * 50
+        Assert.Equal({Date.FromOADate(tick).ToString("MM/dd HH:mm:ss")}, oa.TicksMain.Select(Function(t) t.Label))
     End Sub
 
     <Fact>
@@ -77,6 +84,13 @@ Public Class ChartTests
         Dim d As New MouseAxis_Double(New Axis_Double(0, 10, False, 500), y, 100, 100)
         d.Pan(150, 100)
         Assert.Equal({-1.0, 9.0}, {d.X1, d.X2})
+        ' An OLE date X axis over six hours keeps fractions of a day: 50 px right is 36 min earlier.
+        Dim o As New MouseAxis_OADate(New Axis_OADate(T0.ToOADate, T0.AddHours(6).ToOADate, False, 500), y, 100, 100)
+        o.Pan(150, 100)
+        Assert.Equal(T0.AddMinutes(-36).ToOADate, o.X1, 6)
+        Assert.Equal(T0.AddMinutes(324).ToOADate, o.X2, 6)
+        o.Zoom(600, 100)
+        Assert.Equal(6 / Math.Sqrt(10), (o.X2 - o.X1) * 24, 6)
     End Sub
 
     Private Shared Function Line(y1 As Double, y2 As Double, clr As Color) As AxSeries
