@@ -285,7 +285,8 @@ Public Class MultiLevel
 	End Function
 	Protected Overrides Sub LoadFromXmlNode(node As System.Xml.XmlNode)
 		MyBase.LoadFromXmlNode(node)
-		Me._targettime = XmlUtilities.LoadElement_Double(node, "TargetTime", Double.NaN)
+		' A missing target defaults to the loaded time, as in the constructors.
+		Me._targettime = XmlUtilities.LoadElement_Double(node, "TargetTime", Me._time)
 	End Sub
 	#End Region
 

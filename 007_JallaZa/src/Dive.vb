@@ -708,12 +708,14 @@ Public Class Dive
     End Function
     
     ''' <summary>
-    ''' A missing node only sets the failure flag. The older "DecoTable" element name is accepted,
-    ''' and a default manager is used if neither element exists.
+    ''' A missing node sets the failure flag. The older "DecoTable" element name is accepted,
+    ''' and a default manager is used if neither element exists or the node is missing.
     ''' </summary>
     Friend Sub LoadFromXmlNode(node As XmlNode) Implements IXmlObject.LoadFromXmlNode
         If node Is Nothing Then
             Me._XmlLoadingFailed = True
+            If Me.DecoTableManager Is Nothing Then MyBase._decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
+            If Me.SelectedDecoSchedule Is Nothing Then Me._SelectedDecoSchedule = New DecoSchedule
         Else
             Dim xmlnode As XmlNode = node.SelectSingleNode("DecoTableManager")
             If xmlnode IsNot Nothing Then
@@ -727,7 +729,7 @@ Public Class Dive
             If Me.DecoTableManager Is Nothing Then
                 MyBase._decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
             End If
-            Me._oxygenlevel = XmlUtilities.LoadElement_Double(node, "OxygenLevel", 21.0)
+            Me._oxygenlevel = XmlUtilities.LoadElement_Double(node, "OxygenLevel", Double.NaN)
             xmlnode = node.SelectSingleNode("ScheduleEditor")
             If xmlnode IsNot Nothing Then
                 Me.ScheduleEditor.LoadFromXmlNode(xmlnode)

@@ -313,7 +313,7 @@ Partial Public Class DivePlanning
         _DefaultEditor = New ScheduleEditor(Me)
         _CustomEditor = New CustomScheduleEditor(Me)
         _decotablemanager = parent.DecoTableManager
-        _default_oxygenlevel = preset.OxygenLevel
+        _default_oxygenlevel = preset._default_oxygenlevel
         If preset._default_depth >= 1.0 Then _default_depth = preset._default_depth Else _default_depth = 1.0
         If preset._default_bottomtime >= 1.0 Then _default_bottomtime = preset._default_bottomtime Else _default_bottomtime = 1.0
         _default_multileveldive = preset._default_multileveldive
@@ -1161,6 +1161,7 @@ Partial Public Class DivePlanning
         _XmlLoadingFailed = False
         If node Is Nothing Then
             _XmlLoadingFailed = True
+            If DecoTableManager Is Nothing Then _decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
         Else
             ' Alternate element names are accepted for the table manager and for depth, bottom
             ' time, oxygen and the multi-level flag. The first name found is used.
@@ -1176,7 +1177,7 @@ Partial Public Class DivePlanning
                 End If
             End If
             ' When no table manager is found, a plan with table family None, feet and no table
-            ' is used, so DecoTableManager is never Nothing after a load with a node.
+            ' is used, so DecoTableManager is never Nothing after a load, with or without a node.
             If DecoTableManager Is Nothing Then
                 _decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
             End If
@@ -1187,7 +1188,7 @@ Partial Public Class DivePlanning
             _default_bottomtime = XmlUtilities.LoadElement_Double(node, {"Default_BottomTime", "BottomTime"}, 1.0)
             If _default_depth < 1.0 Then _default_depth = 1.0
             If _default_bottomtime < 1.0 Then _default_bottomtime = 1.0
-            _default_oxygenlevel = XmlUtilities.LoadElement_Double(node, {"Default_OxygenLevel", "OxygenLevel"}, 21.0)
+            _default_oxygenlevel = XmlUtilities.LoadElement_Double(node, {"Default_OxygenLevel", "OxygenLevel"}, Double.NaN)
             Dim xmlDefaultEditor As XmlNode = node.SelectSingleNode("ScheduleEditor")
             If xmlDefaultEditor IsNot Nothing Then
                 DefaultEditor.LoadFromXmlNode(xmlDefaultEditor)

@@ -35,7 +35,7 @@ Partial Public Class DivePlanning
         ' Must be set before ApplyTableChanges and the TableChanged handler at the end.
         _decotablemanager = parent.DecoTableManager
 
-        Me._default_oxygenlevel = preset.OxygenLevel
+        Me._default_oxygenlevel = preset._default_oxygenlevel
 
         ' Depth and time are held to at least 1. For example, a template depth of 0 or NaN becomes
         ' 1, because NaN >= 1 is False.
@@ -167,7 +167,7 @@ Partial Public Class DivePlanning
         Me.FirstLevel.SetTime(SelbeTra.XmlUtilities.LoadElement_Double(node, {"Default_BottomTime", "BottomTime"}, 1.0))
         If Not (Me.FirstLevel.Depth >= 1.0) Then Me.FirstLevel.SetDepth(1.0)
         If Not (Me.FirstLevel.Time >= 1.0) Then Me.FirstLevel.SetTime(1.0)
-        Me._default_oxygenlevel = SelbeTra.XmlUtilities.LoadElement_Double(node, {"Default_OxygenLevel", "OxygenLevel"}, 21.0)
+        Me._default_oxygenlevel = SelbeTra.XmlUtilities.LoadElement_Double(node, {"Default_OxygenLevel", "OxygenLevel"}, Double.NaN)
 
         Dim schednode As XmlNode = node.SelectSingleNode("ScheduleEditor")
         If schednode IsNot Nothing Then

@@ -11,18 +11,7 @@ Partial Public MustInherit Class DiveProfile
 
 #End Region
 #Region " Properties "
-    Public ReadOnly Property DecoTableManager As DecoTableManager
-        Get
-            Return _decotablemanager
-        End Get
-    End Property
-
-    Public ReadOnly Property IsNitroxDive As Boolean
-        Get
-            ' Any oxygen level other than 21, higher or lower, counts as nitrox.
-            Return (OxygenLevel <> 21)
-        End Get
-    End Property
+    ' DecoTableManager and IsNitroxDive are declared once, in DiveProfile.vb.
 #End Region
 #Region " Methods "
     Friend Sub Compute_FirstLevel_EAD_PPO2()

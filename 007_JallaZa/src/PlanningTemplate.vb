@@ -204,7 +204,11 @@ Public Class PlanningTemplate
         ' Reset on every call, so an earlier failure does not stick to a later successful load.
         Me._XmlLoadingFailed = False
         'check for nothing node
-        If node Is Nothing Then Me._XmlLoadingFailed = True : Return
+        If node Is Nothing Then
+            Me._XmlLoadingFailed = True
+            If Me.DecoTableManager Is Nothing Then Me._decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
+            Return
+        End If
         'check scheduler level
         Dim decotablemanagernode As Xml.XmlNode = node.SelectSingleNode("DecoTableManager")
         ' A DecoTableManager element takes precedence over the older DecoTable element.
@@ -228,7 +232,7 @@ Public Class PlanningTemplate
         ' false. A stored depth of 0.4 or NaN therefore loads as 1.
         If Not Me.FirstLevel.Depth >= 1 Then Me.FirstLevel.SetDepth(1)
         If Not Me.FirstLevel.Time >= 1 Then Me.FirstLevel.SetTime(1)
-        Me._default_oxygenlevel = SelbeTra.XmlUtilities.LoadElement_Double(node, {"Default_OxygenLevel", "OxygenLevel"}, 21)
+        Me._default_oxygenlevel = SelbeTra.XmlUtilities.LoadElement_Double(node, {"Default_OxygenLevel", "OxygenLevel"}, Double.NaN)
         'load some information back from the Schedule Editor node if lacking here (classic Planning uses to reside in schedule editor)
         schedulereditornode = node.SelectSingleNode("ScheduleEditor")
         If schedulereditornode IsNot Nothing Then

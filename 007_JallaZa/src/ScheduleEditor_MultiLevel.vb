@@ -257,8 +257,8 @@ Partial Public Class ScheduleEditor_MultiLevel
 
         _RequiresDecompression = False
         ' This compares the raw level time with NoDLimit, which already has the penalty
-        ' subtracted.
-        If level.Time > NoDLimit Then
+        ' subtracted. A NaN limit means the table depth has no no-decompression row.
+        If level.Time > NoDLimit OrElse Double.IsNaN(NoDLimit) Then
             ShowRuleWarning(ruleerror4)
             _RequiresDecompression = True
         ElseIf RuleWarnings.Contains(ruleerror4) Then

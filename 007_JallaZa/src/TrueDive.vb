@@ -484,6 +484,8 @@ Public Class TrueDive
     Protected Overrides Sub LoadFromXmlNode(node As Xml.XmlNode)
         If node Is Nothing Then
             _XmlLoadingFailed = True
+            If DecoTableManager Is Nothing Then _decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
+            If SelectedDecoSchedule Is Nothing Then _SelectedDecoSchedule = New DecoSchedule()
             Return
         End If
 
@@ -501,7 +503,7 @@ Public Class TrueDive
         If DecoTableManager Is Nothing Then _decotablemanager = New DecoTableManager(TableFamily.None, DepthUnit.Ft, "")
 
 
-        _oxygenlevel = XmlUtilities.LoadElement_Double(node, "OxygenLevel", 21)
+        _oxygenlevel = XmlUtilities.LoadElement_Double(node, "OxygenLevel", Double.NaN)
         'schedule editor is loaded first for ppo2/o2%level comparisons
         Dim editorElement As XmlNode = node.SelectSingleNode("ScheduleEditor")
         If editorElement IsNot Nothing Then

@@ -124,4 +124,35 @@ Public Class DiveTests
         Assert.Equal("30/10", e.Planning.SelectedDecoSchedule.Name)
         Assert.True(e.ScheduleEditor.ModRiskFactors.AgeOver50)
     End Sub
+
+    <Fact>
+    Public Sub NitroxDiveKeepsItsOxygenLevel()
+        Dim template As New PlanningTemplate(TableFamily.Norwegian, DepthUnit.M, NorAir, 28, 10)
+        template.OxygenLevel = 32
+        Dim d As New Dive(New DiverRiskFactorData, New RepetitiveDiveData, template)
+        ' An older file keeps the dive's and the planning's oxygen level only inside ScheduleEditor.
+        Dim doc As New XmlDocument
+        doc.AppendChild(d.CreateXmlNode(doc, "Dive"))
+        For Each parent As XmlNode In {doc.DocumentElement, doc.DocumentElement.SelectSingleNode("Planning")}
+            parent.RemoveChild(parent.SelectSingleNode("OxygenLevel|Default_OxygenLevel"))
+            Dim o2 As XmlElement = doc.CreateElement("OxygenLevel")
+            o2.InnerText = "32"
+            parent.SelectSingleNode("ScheduleEditor").AppendChild(o2)
+        Next
+        Dim e As New Dive(doc.DocumentElement)
+        Assert.Equal(32.0, e.OxygenLevel)
+        Assert.Equal(32.0, e.Planning.OxygenLevel)
+
+        ' A template in custom mode (planned on air) keeps its nitrox level for table mode.
+        template.CustomIsSelected = True
+        Dim c As New Dive(New DiverRiskFactorData, New RepetitiveDiveData, template)
+        Assert.Equal(21.0, c.Planning.OxygenLevel)
+        c.Planning.CustomIsSelected = False
+        Assert.Equal(32.0, c.Planning.OxygenLevel)
+
+        ' A missing node is a failed load, and the dive can still be saved.
+        Dim f As New Dive(CType(Nothing, XmlNode))
+        Assert.True(f.XmlLoadingFailed)
+        f.CreateXmlNode(doc, "Dive")
+    End Sub
 End Class

@@ -248,6 +248,20 @@ Public Class PlanningTests
         Assert.True(q.ScheduleEditor.IncludeSafetyStop)
         Assert.Equal(Workloads.High, q.ScheduleEditor.ModRiskFactors.Workload)
         Assert.Equal(24.0, q.CustomEditor.BottomTime)
+
+        ' An older file: the oxygen level only inside ScheduleEditor, a level with no TargetTime.
+        Dim root As XmlElement = doc.DocumentElement
+        root.RemoveChild(root.SelectSingleNode("Default_OxygenLevel"))
+        Dim o2 As XmlElement = doc.CreateElement("OxygenLevel")
+        o2.InnerText = "32"
+        root.SelectSingleNode("ScheduleEditor").AppendChild(o2)
+        Dim lvlnode As XmlNode = root.SelectSingleNode("AdditionalDepthLevels/DepthLevel")
+        lvlnode.RemoveChild(lvlnode.SelectSingleNode("TargetTime"))
+        Dim r As New PlanningTemplate(root)
+        Assert.Equal(32.0, r.OxygenLevel)
+        Assert.Equal(3.0, r.MultiLevelDive_Targets.Single.TargetTime)
+        ' A missing node is a failed load with the default table manager.
+        Assert.True(New PlanningTemplate(CType(Nothing, XmlNode)).XmlLoadingFailed)
     End Sub
 
     <Fact>
