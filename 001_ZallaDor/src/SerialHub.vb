@@ -115,9 +115,10 @@ Public Class SerialHub
             ReadExisting()
             Write(buffer, 0, buffer.Length)
         End SyncLock
-        ' An upper bound of count + echoOffset + 4 reads count + 5 bytes after the echo; count 6
-        ' with no echo reads 11 bytes.
-        ReDim buffer(count + echoOffset + 4)
+        ' The reply is address, function, count payload bytes and the two checksum bytes, so an
+        ' upper bound of count + echoOffset + 3 reads count + 4 bytes after the echo; count 6
+        ' with no echo reads 10 bytes.
+        ReDim buffer(count + echoOffset + 3)
         SyncLock Me
             For i As Integer = 0 To buffer.Length - 1
                 buffer(i) = ReadByte()
@@ -132,8 +133,8 @@ Public Class SerialHub
             If buffer(echoOffset + 2) = &H20 Then Throw New SerialHubNotInitializedException()
             Throw New SerialHubTransmitException()
         End If
-        ' Skips the address and function bytes; count 6 returns two bytes.
-        Return buffer.Skip(echoOffset + 2).Take(count - 4).ToArray()
+        ' Skips the address and function bytes; count 6 returns the six payload bytes.
+        Return buffer.Skip(echoOffset + 2).Take(count).ToArray()
     End Function
     Private Function SatSystems_SendReceive(msg As String) As String
         ' Each character must fit in one byte; CByte throws on code points above 255.
@@ -146,8 +147,8 @@ Public Class SerialHub
         End SyncLock
         Dim crc() As Byte = Crc16(buffer, 0, buffer.Length, 0)
         SyncLock Me
-            ' The frame is the message, then the checksum as hexadecimal text, then CR.
-            Write(msg & Hex(crc(0)).ToString & Hex(crc(1)).ToString & ChrW(13))
+            ' The frame is the message, then the checksum as four hexadecimal digits, then CR.
+            Write(msg & crc(0).ToString("X2") & crc(1).ToString("X2") & ChrW(13))
         End SyncLock
         Dim cr(0) As Byte
         Dim start As Date = Date.Now
@@ -164,8 +165,8 @@ Public Class SerialHub
         ' The checksum covers everything before the four hex digits and the CR.
         crc = Crc16(cr, 0, cr.Length - 5, 0)
         Dim _appendedCrcOffset As Integer = cr.Length - 5
-        If Hex(crc(0)).ToString <> ChrW(cr(_appendedCrcOffset)) & ChrW(cr(_appendedCrcOffset + 1)) Then Throw New ValidationException()
-        If Hex(crc(1)).ToString <> ChrW(cr(_appendedCrcOffset + 2)) & ChrW(cr(_appendedCrcOffset + 3)) Then Throw New ValidationException()
+        If crc(0).ToString("X2") <> ChrW(cr(_appendedCrcOffset)) & ChrW(cr(_appendedCrcOffset + 1)) Then Throw New ValidationException()
+        If crc(1).ToString("X2") <> ChrW(cr(_appendedCrcOffset + 2)) & ChrW(cr(_appendedCrcOffset + 3)) Then Throw New ValidationException()
         ' Only replies starting with "!" carry data, and the payload starts after a seven-byte
         ' header. Any other reply gives Nothing, which ListSensors treats as no sensor.
         If cr(0) = AscW("!"c) Then
@@ -198,7 +199,7 @@ Public Class SerialHub
             }
             Try
                 Dim serialNumber As Byte() = Me.Keller_InitializeSlave(modbusAddress)
-                If (CInt(HubType) Mod 2) <> 0 Then _HubType += SerialHubType.KellerDepthmeter
+                If (CInt(HubType) And 2) = 0 Then _HubType += SerialHubType.KellerDepthmeter
                 ' Contains compares Slave by field values, so a repeat scan adds no duplicate.
                 If Not _Slaves.Contains(_slave) Then _Slaves.Add(_slave)
             Catch ex As Exception
@@ -213,7 +214,7 @@ Public Class SerialHub
             }
             Try
                 If SatSystems_GetModel(serialAddress) IsNot Nothing Then
-                    If (CInt(HubType) Mod 4) <> 0 Then _HubType += SerialHubType.SatSystemsGasSensor
+                    If (CInt(HubType) And 4) = 0 Then _HubType += SerialHubType.SatSystemsGasSensor
                     If Not _Slaves.Contains(_slave) Then _Slaves.Add(_slave)
                 Else
                     If _Slaves.Contains(_slave) Then _Slaves.Remove(_slave)
@@ -225,7 +226,7 @@ Public Class SerialHub
         ' The Analox sensor is tried only when no addressed sensor answered.
         If Slaves.Count = 0 Then
             If Analox_GetReadings().IsEmpty = False Then
-                If (CInt(HubType) Mod 1) <> 0 Then _HubType = SerialHubType.AnaloxGasSensor
+                If (CInt(HubType) And 1) = 0 Then _HubType = SerialHubType.AnaloxGasSensor
             End If
         End If
         If IsOpen Then Close()
@@ -250,12 +251,15 @@ Public Class SerialHub
         End Set
     End Property
     ''' <summary>
-    ''' DefaultValue only informs the designer and serialization; it doesn't set the value.
+    ''' Sets the port's own DtrEnable, RtsEnable and timeouts; 50 ms timeouts end a probe of an
+    ''' address with no device.
     ''' </summary>
-    <DefaultValue(True)> Public Property DtrEnable As Boolean
-    <DefaultValue(True)> Public Property RtsEnable As Boolean
-    <DefaultValue(50)> Public Property ReadTimeout As Integer
-    <DefaultValue(50)> Public Property WriteTimeout As Integer
+    Public Sub New()
+        DtrEnable = True
+        RtsEnable = True
+        ReadTimeout = 50
+        WriteTimeout = 50
+    End Sub
 
     '
     ' Analox Gas Sensor Methods
@@ -268,16 +272,16 @@ Public Class SerialHub
             Parts = Me.ReadExisting().Split(",")
         End SyncLock
         Dim Result As New GasSensor_Data With {.IsEmpty = True}
-        If Parts Is Nothing Then Return Nothing
-        If Not Parts(Parts.Length - 1).Contains("SDA") Then Return Nothing
-        If Not (Parts(2) = "OK" Or Parts(2) = "Fault") Then Return Nothing
+        If Parts Is Nothing Then Return Result
+        If Not Parts(Parts.Length - 1).Contains("SDA") Then Return Result
+        If Not (Parts(2) = "OK" Or Parts(2) = "Fault") Then Return Result
         Result.IsEmpty = False
         ' Fields 0 and 1 split on "-" and ":" into year, month, day, hour, minute and second.
         Dim DateTimeString = Parts(0).Split("-").Concat(Parts(1).Split(":")).ToArray()
         Result.Date = New Date(DateTimeString(0), DateTimeString(1), DateTimeString(2),
                                DateTimeString(3), DateTimeString(4), DateTimeString(5))
-        ' Swaps "." for "," before parsing with the current culture.
-        Result.Value1 = Double.Parse(Parts(4).Replace(".", ","))
+        ' The sensor sends a point as decimal separator, whatever the host culture.
+        Result.Value1 = Double.Parse(Parts(4), Globalization.CultureInfo.InvariantCulture)
         Result.Unit1 = Parts(3)
         Return Result
     End Function
@@ -303,27 +307,30 @@ Public Class SerialHub
     '
 
     Public Function SatSystems_GetModel(addr As UInt16) As String
-        ' The address is sent as unpadded hexadecimal, so 26 becomes "*1A;MD;".
-        Return SatSystems_SendReceive("*" & Hex(addr).ToString & ";MD;")
+        ' The address is sent as two hexadecimal digits, so 5 becomes "*05;MD;".
+        Return SatSystems_SendReceive("*" & addr.ToString("X2") & ";MD;")
     End Function
     Public Function SatSystems_GetReadings(addr As UInt16) As GasSensor_Data
         Dim Parts
         SyncLock Me
-            Parts = SatSystems_SendReceive("*" & Hex(addr).ToString & ";RD;").Split(";")
+            ' A reply without data gives Nothing, read as no fields.
+            Parts = If(SatSystems_SendReceive("*" & addr.ToString("X2") & ";RD;"), "").Split(";")
         End SyncLock
         Dim Result As New GasSensor_Data With {
             .IsEmpty = Not (Parts.Length > 1)
         }
+        If Result.IsEmpty Then Return Result
         ' Fields 1 and 2 each hold "value unit".
         Dim Value1Parts = Parts(1).Split(" ")
         Dim Value2Parts = Parts(2).Split(" ")
         ' Replies carry no timestamp, so the local read time is used.
         Result.Date = Date.Now
-        Result.Value1 = Double.Parse(Value1Parts(0))
+        Result.Value1 = Double.Parse(Value1Parts(0), Globalization.CultureInfo.InvariantCulture)
         Result.Unit1 = Value1Parts(1)
-        Result.Value2 = Double.Parse(Value2Parts(0))
+        Result.Value2 = Double.Parse(Value2Parts(0), Globalization.CultureInfo.InvariantCulture)
         Result.Unit2 = Value2Parts(1)
-        Result.Alarms = If(Parts(Parts.Length - 2).Contains("M"), Parts(Parts.Length - 2).Split(" ")(0), Parts(Parts.Length - 3).Split(" ")(0))
+        ' A muted-alarm field ("M"), when present, sits between the alarms and the statuses.
+        Result.Alarms = If(Parts(Parts.Length - 2).Contains("M"), Parts(Parts.Length - 3).Split(" ")(0), Parts(Parts.Length - 2).Split(" ")(0))
         Result.MutedAlarms = If(Parts(Parts.Length - 2).Contains("M"), Parts(Parts.Length - 2).Split(" ")(0), Nothing)
         ' Statuses come from the first token of the last field.
         Result.Statuses = Parts(Parts.Length - 1).Split(" ")(0)
