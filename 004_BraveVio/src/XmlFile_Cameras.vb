@@ -188,10 +188,10 @@ Friend Class XmlFile_Cameras
                         stream.Close()
                     End Using
                 End SyncLock
-                ' A file that fails to load falls through and is overwritten by an empty Cameras
-                ' root.
                 Exit Sub
             Catch ex As Exception
+                ' A file that fails to load is kept as it is and no document is loaded.
+                Me.xmlDoc = Nothing : Exit Sub
             End Try
         Else
             ' An invalid folder leaves no document and writes nothing.
