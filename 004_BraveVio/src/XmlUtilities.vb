@@ -368,10 +368,8 @@ Public Class XmlUtilities
                             value = New DateTime(year, month, day, hour, minute, second)
                             Return value
                         Catch ex As Exception
-                            ' A malformed ADS stamp returns the default at once without trying the
-                            ' remaining names, whereas text that fails DateTime.TryParse moves on
-                            ' to the next name.
-                            Return defaultvalue
+                            ' A malformed ADS stamp moves on to the next name, as text that fails
+                            ' DateTime.TryParse does.
                         End Try
                     Else
                         If (DateTime.TryParse(child.InnerText, value)) Then

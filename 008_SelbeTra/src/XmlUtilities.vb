@@ -730,10 +730,8 @@ Public Class XmlUtilities
                             date2 = New Date(year, month, day, hour, minute, second)
                             Return date2
                         Catch ex As Exception
-                            ' An exception on the prefixed path returns defaultvalue at once, and
-                            ' the remaining names are not tried. An unreadable value without the
-                            ' prefix instead falls through to the next name.
-                            Return defaultvalue
+                            ' An unreadable prefixed value falls through to the next name, as an
+                            ' unreadable value without the prefix does.
                         End Try
                     Else
                         Dim value As Date

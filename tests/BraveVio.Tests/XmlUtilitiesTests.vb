@@ -47,7 +47,7 @@ Public Class XmlUtilitiesTests
         Assert.Equal(3.5, XmlUtilities.LoadElement_Double(root, {"newname", "bad", "oldname"}))
         Assert.Equal("x", XmlUtilities.LoadElement_String(root, {"missing", "bad", "oldname"}))
         Assert.Equal(New Date(2020, 1, 2), XmlUtilities.LoadElement_Date(root, {"bad", "olddate"}))
-        Assert.Equal(Date.MinValue, XmlUtilities.LoadElement_Date(root, {"brokendate", "olddate"}))
+        Assert.Equal(New Date(2020, 1, 2), XmlUtilities.LoadElement_Date(root, {"brokendate", "olddate"}))
         Assert.Equal(9, XmlUtilities.LoadElement_Integer(root, {"a", "b"}, 9))
     End Sub
 
