@@ -398,9 +398,9 @@ namespace RenvoLor
 				IPin aDumpIn = DsFindPin.ByDirection(m_aDump, PinDirection.Input, 0);
 				m_graph.Connect(aTeeOut, aDumpIn);
 			}
-			// Output 1 exists only once output 0 has been connected; Render lets the graph builder
-			// choose the audio renderer for it.
-			aTeeOut = DsFindPin.ByDirection(m_aTee, PinDirection.Output, 1);
+			// Output 1 exists only once output 0 has been connected, so with muted audio output 0
+			// is rendered; Render lets the graph builder choose the audio renderer for it.
+			aTeeOut = DsFindPin.ByDirection(m_aTee, PinDirection.Output, muteaudio ? 0 : 1);
 			m_graph.Render(aTeeOut);
 			return ret;
 		}
@@ -471,6 +471,7 @@ namespace RenvoLor
 		//----------------------------------------------------------------------------------------------------------------------
 		public int TakeSnapshot(ref byte[] data, ref int size)
 		{
+			if (!m_previewRunning) return (int)ErrorType.NotRunning;
 			int ret = (int)ErrorType.Success;
 			BitmapInfoHeader bmphdr = new BitmapInfoHeader();
 			bmphdr.Size = Marshal.SizeOf(typeof(BitmapInfoHeader));
@@ -585,7 +586,8 @@ namespace RenvoLor
 		{
 			if (m_previewRunning) return (int)ErrorType.Running;
 			int ret = BuildPreviewGraph();
-			if (ret != (int)ErrorType.Success) return ret;
+			// A graph that failed part way is released, so a retry starts from nothing.
+			if (ret != (int)ErrorType.Success) { StopStream(); return ret; }
 			// With no reference clock, the renderers show each sample as soon as it arrives
 			// instead of waiting for its timestamp.
 			m_filter.SetSyncSource(null);
@@ -606,7 +608,7 @@ namespace RenvoLor
 		{
 			if (m_previewRunning) return (int)ErrorType.Running;
 			int ret = BuildRecordGraph(muteaudio);
-			if (ret != (int)ErrorType.Success) return ret;
+			if (ret != (int)ErrorType.Success) { StopStream(); return ret; }
 			// The dump filters exist only once the record graph is built, so the stored file name
 			// is applied to them now.
 			SetFileName(m_file);
@@ -686,6 +688,7 @@ namespace RenvoLor
 
 			if (cb != null)
 			{
+				if (m_vISample == null) return (int)ErrorType.NotRunning;
 				m_vCallback = new SampleGrabberCB();
 				m_vCallback.sampleEvent += cb;
 				// A second argument of 0 selects SampleCB rather than BufferCB.

@@ -34,7 +34,8 @@ namespace RenvoLor {
             lock (m_Lock) {
                 if (pmt.majorType != MediaType.Video)
                     return COMHelper.E_FAIL;
-                if (pmt.subType != MediaSubType.RGB555 && pmt.subType != MediaSubType.RGB565 && pmt.subType != MediaSubType.RGB24 && pmt.subType != MediaSubType.RGB32)
+                // Only RGB24 matches the input type given to the sink writer in Init.
+                if (pmt.subType != MediaSubType.RGB24)
                     return COMHelper.E_FAIL;
                 if (pmt.formatType == FormatType.VideoInfo && pmt.formatSize >= Marshal.SizeOf(typeof(VideoInfoHeader)) && (pmt.formatPtr != IntPtr.Zero))
                     return COMHelper.S_OK;
@@ -106,7 +107,8 @@ namespace RenvoLor {
 
                 Marshal.ReleaseComObject(sample);
                 Marshal.ReleaseComObject(media);
-                return (int)COMHelper.S_OK;
+                // A failed write, e.g. a full disk, is passed on to the caller.
+                return hr;
             }
         }
 
