@@ -186,6 +186,7 @@ Friend Class DepthmeterSimulation
         Me._Pressure = Me.filtereddata.MeanValue
         Me._PressureVariation = Me.filtereddata.MeanVariation
         Me._Temperature = temperature
+        Me._ReadingTimeStamp = Now
 
         ' The reference takes the raw control value, not the filtered mean that Pressure reports.
         If Me.readsurface = True Then

@@ -187,6 +187,20 @@ Friend Class GasAnalyzerSimulation
             _Address = XmlUtilities.LoadElement_Integer(ne, NameOf(Address), 0)
             node = ne
 
+            ' The saved spin box values and units are put back, with the designer's 1 for a
+            ' missing value, and the address label is refreshed.
+            _Value1 = XmlUtilities.LoadElement_Double(ne, NameOf(Value1), 1)
+            _Value2 = XmlUtilities.LoadElement_Double(ne, NameOf(Value2), 1)
+            _Value3 = XmlUtilities.LoadElement_Double(ne, NameOf(Value3), 1)
+            _Value4 = XmlUtilities.LoadElement_Double(ne, NameOf(Value4), 1)
+            _Unit1 = XmlUtilities.LoadElement_String(ne, NameOf(Unit1), Nothing)
+            _Unit2 = XmlUtilities.LoadElement_String(ne, NameOf(Unit2), Nothing)
+            _Unit3 = XmlUtilities.LoadElement_String(ne, NameOf(Unit3), Nothing)
+            _Unit4 = XmlUtilities.LoadElement_String(ne, NameOf(Unit4), Nothing)
+            UIdispatcher.Invoke(Sub()
+                                    Me.SetValues(1, Address)
+                                End Sub)
+
             ' Comparing with Nothing treats an empty ID or DeviceName and an Address of 0 as
             ' missing. The values read above stay set even when loading fails.
             If ID = Nothing Or DeviceName = Nothing Or Address = Nothing Then

@@ -66,8 +66,8 @@ Public Interface ICommunicationHub
     Function ReadTo(value As String) As String
 
     ''' <summary>
-    ''' Serial returns only what is already buffered; TCP reads until the remote end closes, giving
-    ''' "" on failure.
+    ''' Serial returns only what is already buffered; TCP reads until the remote end closes or the
+    ''' receive timeout passes, and returns what was read.
     ''' </summary>
     Function ReadToEnd() As String
     Sub Write(buffer As Byte(), offset As Integer, count As Integer)

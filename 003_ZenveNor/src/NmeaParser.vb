@@ -3,7 +3,8 @@
 
 ''' <summary>
 ''' Turns NMEA text into one structure per recognised sentence. A failed checksum gives a default
-''' structure, but a sentence that passes with short or empty fields throws from Substring or Parse.
+''' structure. An empty GSV SNR, RMC magnetic variation or VTG magnetic track reads as 0, but a
+''' sentence that passes with other short or empty fields throws from Substring or Parse.
 ''' </summary>
 Public Class NmeaParser
     ''' <summary>
@@ -158,8 +159,8 @@ Public Class NmeaParser
         .X = Math.Floor(X),
         .Y = Math.Floor(Y),
         .Z = Zoom,
-        .W = Size * (X - Math.Floor(X)),
-        .H = Size * (Y - Math.Floor(Y)),
+        .W = Math.Floor(Size * (X - Math.Floor(X))),
+        .H = Math.Floor(Size * (Y - Math.Floor(Y))),
         .S = Size
     }
     End Function
@@ -398,7 +399,9 @@ Public Class NmeaParser
                 Satellite.SatelliteId = Integer.Parse(Values(I * 4 + 4))
                 Satellite.Elevation = Integer.Parse(Values(I * 4 + 5))
                 Satellite.Azimuth = Integer.Parse(Values(I * 4 + 6))
-                Satellite.Snr = Integer.Parse(Values(I * 4 + 7).Split(New [Char]() {"*"c})(0))
+                ' A satellite in view but not tracked has an empty SNR, read as 0.
+                Dim Snr As String = Values(I * 4 + 7).Split(New [Char]() {"*"c})(0)
+                Satellite.Snr = If(Snr = "", 0, Integer.Parse(Snr))
                 ' NmeaSatellite is a structure, so this stores a copy, and filling Satellite for
                 ' the next pass does not alter it.
                 Satellites.Satellite(I) = Satellite
@@ -445,8 +448,10 @@ Public Class NmeaParser
             ret.Heading = Single.Parse(Values(8))
             ' Degrees True
             ret.Date = New DateTime(CInt("20" + Values(9).Substring(4, 2)), CInt(Values(9).Substring(2, 2)), CInt(Values(9).Substring(0, 2)), ret.UtcTime.Hour, ret.UtcTime.Minute, ret.UtcTime.Second)
-            ret.Declination = Single.Parse(Values(10))
+            ' An empty magnetic variation stays 0.
+            If Values(10) <> "" Then ret.Declination = Single.Parse(Values(10))
             ' Degrees, East is positive
+            If Split(Values(11), "*")(0) = "W" Then ret.Declination = -ret.Declination
             Return ret
         Else
             ' Checksum Error!
@@ -468,7 +473,8 @@ Public Class NmeaParser
             ' Degrees
             ret.HasReference = CBool(IIf(Values(2) = "T", True, False))
             ' True
-            ret.Declination = Single.Parse(Values(3))
+            ' An empty magnetic track stays 0.
+            If Values(3) <> "" Then ret.Declination = Single.Parse(Values(3))
             ' Degrees
             ret.Magnetic = CBool(IIf(Values(4) = "M", True, False))
             ' Magnetic

@@ -15,10 +15,17 @@ Friend Class TCPHub : Implements ICommunicationHub
     End Sub
 
     Public Sub Open() Implements ICommunicationHub.Open
-        ' A closed TcpClient cannot reconnect, so each Open builds a new one. Reads and writes
-        ' throw IOException after 300 ms.
+        ' A closed TcpClient cannot reconnect, so each Open closes the one it replaces and builds
+        ' a new one. Reads and writes throw IOException after 300 ms.
+        client.Close()
         client = New TcpClient With {.ReceiveTimeout = 300, .SendTimeout = 300}
-        client.Connect(_host, _port)
+        Try
+            client.Connect(_host, _port)
+        Catch
+            ' A client that failed to connect is closed before the error reaches the caller.
+            client.Close()
+            Throw
+        End Try
         stream = client.GetStream
         reader = New StreamReader(stream)
     End Sub
@@ -59,17 +66,16 @@ Friend Class TCPHub : Implements ICommunicationHub
             If charFromStream = -1 Then Exit While
 
             textBuilder.Append(ChrW(charFromStream))
+            ' sliceOfStr holds the last value.Length characters read, oldest first.
+            Array.Copy(sliceOfStr, 1, sliceOfStr, 0, value.Length - 1)
+            sliceOfStr(value.Length - 1) = ChrW(charFromStream)
 
             sliceOfStrIndex += 1
             If sliceOfStrIndex >= value.Length Then
-                'Reads a specified maximum number of characters from the string into a buffer, beginning at the specified index.
-                reader.ReadBlock(sliceOfStr, 0, value.Length)
                 If sliceOfStr = value Then
-                    reader.BaseStream.Seek(-value.Length, SeekOrigin.Current)
+                    ' As on a serial port, the value is consumed and left out of the result.
+                    textBuilder.Length -= value.Length
                     Exit While
-                Else
-                    Array.Copy(sliceOfStr, 1, sliceOfStr, 0, value.Length - 1)
-                    sliceOfStr(value.Length - 1) = ChrW(charFromStream)
                 End If
             End If
         End While
@@ -78,11 +84,17 @@ Friend Class TCPHub : Implements ICommunicationHub
     End Function
 
     Public Function ReadToEnd() As String Implements ICommunicationHub.ReadToEnd
+        Dim textBuilder As New StringBuilder
+        ' Read one character at a time, so what came before the receive timeout is kept.
         Try
-            Return reader.ReadToEnd
+            Dim charFromStream As Integer = reader.Read
+            While charFromStream <> -1
+                textBuilder.Append(ChrW(charFromStream))
+                charFromStream = reader.Read
+            End While
         Catch ex As Exception
-            Return ""
         End Try
+        Return textBuilder.ToString
     End Function
 
     Public Property BaudRate As Integer Implements ICommunicationHub.BaudRate

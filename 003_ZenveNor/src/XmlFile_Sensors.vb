@@ -272,9 +272,8 @@ Friend Class XmlFile_Sensors
         Dim xmltype As XmlNode = node.SelectSingleNode("Type")
         Dim sensortype As SensorTypes
         If xmltype IsNot Nothing Then
-            ' Enum.Parse accepts a name or a number and throws on unknown text. The exception
-            ' propagates to the caller.
-            sensortype = [Enum].Parse(GetType(SensorTypes), xmltype.InnerText)
+            ' Enum.TryParse accepts a name or a number. An entry with unknown text is left out.
+            If Not [Enum].TryParse(xmltype.InnerText, sensortype) Then Return Nothing
         Else
             sensortype = SensorTypes.Undefined
         End If
@@ -320,8 +319,6 @@ Friend Class XmlFile_Sensors
         ' A fresh document replaces any loaded one.
         xmlDoc = New XmlDocument
         If IO.File.Exists(fullpath) Then
-            ' A file that exists but cannot be read falls through and is overwritten with an empty
-            ' Sensors root.
             Try
                 SyncLock lockobject
                     ' Open the stream and read it back.
@@ -332,6 +329,10 @@ Friend Class XmlFile_Sensors
                 End SyncLock
                 Return
             Catch ex As Exception
+                ' A file that exists but cannot be read is left as it is. With no document, every
+                ' public method returns False or an empty list.
+                xmlDoc = Nothing
+                Exit Sub
             End Try
         Else
             ' The folder is only created for a rooted, already normalised path. Otherwise no
@@ -344,7 +345,7 @@ Friend Class XmlFile_Sensors
             End If
         End If
 
-        ' Either the file could not be read or it doesn't exist yet
+        ' The file doesn't exist yet
         ' Let's create it
         Try
             ' An empty Sensors root gives later XPath queries a DocumentElement to work from.

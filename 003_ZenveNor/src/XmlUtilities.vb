@@ -171,7 +171,7 @@ Friend Class XmlUtilities
         Dim node As XmlNode = GetNode(parentnode, childnodename)
 
         If node IsNot Nothing Then
-            If Not String.IsNullOrWhiteSpace(node.InnerText) AndAlso node.InnerText.Substring(0, 3) = "ADS" Then
+            If Not String.IsNullOrWhiteSpace(node.InnerText) AndAlso node.InnerText.Length >= 3 AndAlso node.InnerText.Substring(0, 3) = "ADS" Then
                 Try
                     ' Fields that fail to parse stay 0. A zero month or day, or fewer than seven
                     ' parts, makes the index or the Date constructor throw, and the default is
@@ -201,8 +201,8 @@ Friend Class XmlUtilities
     End Function
 
     ''' <summary>
-    ''' Handles formats like the single-name overload. A node whose ADS text is invalid returns the
-    ''' default at once, without trying the next name.
+    ''' Handles formats like the single-name overload. A name whose text fails to parse does not
+    ''' stop the search. The next name is tried.
     ''' </summary>
     Public Shared Function LoadElement_Date(ByRef parentnode As XmlElement, childnodenames As String(), Optional ByVal defaultvalue As Date = Nothing) As Date
 
@@ -211,7 +211,7 @@ Friend Class XmlUtilities
                 Dim node As XmlNode = GetNode(parentnode, n)
 
                 If node IsNot Nothing Then
-                    If Not String.IsNullOrWhiteSpace(node.InnerText) AndAlso node.InnerText.Substring(0, 3) = "ADS" Then
+                    If Not String.IsNullOrWhiteSpace(node.InnerText) AndAlso node.InnerText.Length >= 3 AndAlso node.InnerText.Substring(0, 3) = "ADS" Then
                         Try
                             Dim parts As String() = node.InnerText.Split(","c)
                             Dim Year, Month, Day, Hour, Minute, Second As Integer
@@ -224,7 +224,7 @@ Friend Class XmlUtilities
                             Dim d As New Date(Year, Month, Day, Hour, Minute, Second)
                             Return d
                         Catch ex As Exception
-                            Return defaultvalue
+                            Continue For
                         End Try
                     Else
                         Dim d As Date

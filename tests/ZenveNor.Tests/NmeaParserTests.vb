@@ -62,6 +62,27 @@ Public Class NmeaParserTests
     End Sub
 
     <Fact>
+    Public Sub EmptyFieldsReadAsZero()
+        ' An untracked satellite sends no SNR, and many receivers leave the magnetic fields empty.
+        Dim items As List(Of Object) = Parse(
+            "$GPGSV,1,1,02,33,10,118,40,34,04,354,*77",
+            "$GPRMC,225446,A,4916.4500,N,12311.1200,W,000.5,054.7,191194,,*02",
+            "$GPVTG,89.68,T,,M,0.00,N,0.0,K*5F",
+            "$GPRMC,225446,A,4916.4500,N,12311.1200,W,000.5,054.7,191194,020.3,W*7A")
+        Dim group As NmeaSatellites = items(0)
+        Assert.Equal({40, 0}, group.Satellite.Select(Function(s) s.Snr))
+        Dim rmc As NmeaSpecificData = items(1)
+        Assert.Equal(54.7F, rmc.Heading)
+        Assert.Equal(0.0F, rmc.Declination)
+        Dim vtg As NmeaSpeedDirection = items(2)
+        Assert.Equal(89.68F, vtg.Heading)
+        Assert.Equal(0.0F, vtg.Declination)
+        ' A westerly variation is negative.
+        Dim west As NmeaSpecificData = items(3)
+        Assert.Equal(-20.3F, west.Declination)
+    End Sub
+
+    <Fact>
     Public Sub BadChecksumIsRefused()
         Dim gga As NmeaGpsFixedData = Parse("$GPGGA,183716,4230.6200,N,00140.7926,E,2,03,4.3,91.3,M,50.2,M,4.5,0134*55").Single()
         Assert.Equal(0.0, gga.Latitude)
