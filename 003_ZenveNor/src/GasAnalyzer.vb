@@ -72,10 +72,12 @@ Friend Class GasAnalyzer
             Function()
                 Try
                     If _Type = SensorTypes.SatSystems AndAlso hub.SatSystems_GetModel(CUShort(_Address)) IsNot Nothing Then
-                    ElseIf _Type = SensorTypes.Analox AndAlso hub.Analox_GetReadings.IsEmpty Then
+                        Return True
+                    ElseIf _Type = SensorTypes.Analox AndAlso Not hub.Analox_GetReadings.IsEmpty Then
+                        Return True
                     End If
-                    ' Returns False only when a hub call throws.
-                    Return True
+                    ' No model, no reading or an unknown type: the device is not there.
+                    Return False
                 Catch ex As Exception
                     Return False
                 End Try
@@ -98,7 +100,7 @@ Friend Class GasAnalyzer
                 Catch ex As Exception
                 End Try
                 ' Returned for an unknown type or when the hub call throws.
-                Return Nothing
+                Return New SerialHub.GasAnalyzer_Data With {.IsEmpty = True}
             End Function)
     End Function
 
@@ -144,7 +146,7 @@ Friend Class GasAnalyzer
             If String.IsNullOrWhiteSpace(ID) Or
                 String.IsNullOrWhiteSpace(DeviceName) Or
                 Address = 0 Or
-                String.IsNullOrWhiteSpace(CStr(CInt(Type))) Then
+                Type = SensorTypes.Undefined Then
                 _XmlLoadingFailed = True
             End If
 

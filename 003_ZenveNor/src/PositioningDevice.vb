@@ -146,12 +146,12 @@ Friend Class PositioningDevice
                             Try
                                 ' Actual Init procedure
                                 If Me._Type = SensorTypes.NmeaPos And
-                                    hub.Nmea_GetReadings Is Nothing Then
+                                    hub.Nmea_GetReadings IsNot Nothing Then
+                                    Return True
                                 End If
-                                ' And does not short-circuit, so hub.Nmea_GetReadings is queried
-                                ' whatever the type. Only an exception from it, or a Nothing hub,
+                                ' Another type, no sentence read, or an exception from the hub
                                 ' makes initialization return False.
-                                Return True
+                                Return False
                             Catch ex As Exception
                                 Return False
                             End Try

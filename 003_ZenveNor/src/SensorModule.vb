@@ -460,11 +460,12 @@ Public Module SensorModule
                                    End Try
                                End Sub)
                 ' A hub is kept only if it reported at least one hub type. A known hub that now
-                ' reports none is dropped from the registry.
+                ' reports none is dropped from the registry, and a hub not kept is closed.
                 If targethub.HubTypes.Count > 0 And Not serialhubs.Contains(targethub) Then
                     serialhubs.Add(targethub)
-                ElseIf targethub.HubTypes.Count = 0 And serialhubs.Contains(targethub) Then
-                    serialhubs.Remove(targethub)
+                ElseIf targethub.HubTypes.Count = 0 Then
+                    If serialhubs.Contains(targethub) Then serialhubs.Remove(targethub)
+                    targethub.Close()
                 End If
             End If
         Next
@@ -489,9 +490,10 @@ Public Module SensorModule
         ' above instead of reading devices twice.
         readingsensors = True
 
-        'Read data from connected sensors
+        'Read data from connected sensors, each kind from a snapshot, as the lists can change
+        'while a read is awaited
         Dim changedsensors As New List(Of ISensorBase)
-        For Each dm In depthmeters
+        For Each dm In SM_Depthmeters
             Await dm.ReadDataAsync
             ' Inactive and lost sensors are collected so a hub rescan can try to recapture them.
             If dm.Status = DeviceStatus.Inactive Or dm.Status = DeviceStatus.Lost Then
@@ -499,21 +501,21 @@ Public Module SensorModule
             End If
         Next
 
-        For Each ga In gasanalyzers
+        For Each ga In SM_GasAnalyzers
             Await ga.ReadDataAsync
             If ga.Status = DeviceStatus.Inactive Or ga.Status = DeviceStatus.Lost Then
                 changedsensors.Add(ga)
             End If
         Next
 
-        For Each pd In positioningdevices
+        For Each pd In SM_PositioningDevices
             Await pd.ReadDataAsync
             If pd.Status = DeviceStatus.Inactive Or pd.Status = DeviceStatus.Lost Then
                 changedsensors.Add(pd)
             End If
         Next
 
-        For Each tg In thicknessgauges
+        For Each tg In SM_ThicknessGauges
             Await tg.ReadDataAsync
             If tg.Status = DeviceStatus.Inactive Or tg.Status = DeviceStatus.Lost Then
                 changedsensors.Add(tg)
@@ -560,8 +562,10 @@ Public Module SensorModule
                                 If changedsensors.Contains(capturedslave) Then changedsensors.Remove(capturedslave)
                             Next
                             serialhubs.Add(targethub)
-                        ElseIf targethub.HubTypes.Count = 0 And serialhubs.Contains(targethub) Then
-                            serialhubs.Remove(targethub)
+                        ElseIf targethub.HubTypes.Count = 0 Then
+                            ' A hub not kept is closed, so its port can be opened again.
+                            If serialhubs.Contains(targethub) Then serialhubs.Remove(targethub)
+                            targethub.Close()
                         End If
                     End If
                 Next

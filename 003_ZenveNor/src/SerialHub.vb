@@ -219,12 +219,12 @@ Public Class SerialHub
         If _capturedslaves.Count = 0 Then
             Dim analoxData As Object = Analox_GetReadings()
             If TypeOf (analoxData) Is GasAnalyzer_Data And Not analoxData.IsEmpty Then
-                ' Each pass removes every sensor it visits from the captured list before its
-                ' match, so a sensor captured by an earlier pass in this block can be released
-                ' here.
+                ' Each pass removes only its matching sensor from the captured list before
+                ' adding it, so no sensor is listed twice and a sensor captured by an earlier
+                ' pass in this block stays captured.
                 For Each sensor In sensors
-                    If _capturedslaves.Contains(sensor) Then _capturedslaves.Remove(sensor)
                     If sensor.Address = analoxData.Address Then
+                        If _capturedslaves.Contains(sensor) Then _capturedslaves.Remove(sensor)
                         _capturedslaves.Add(sensor)
                         sensor.Master = Me
                         Exit For
@@ -236,9 +236,10 @@ Public Class SerialHub
             Dim nmeaData As Object = Nmea_GetReadings()
             If nmeaData IsNot Nothing Then
                 For Each sensor In sensors
-                    If _capturedslaves.Contains(sensor) Then _capturedslaves.Remove(sensor)
-                    ' -1 is the address ListAllSlaves gives NMEA devices.
-                    If sensor.Address = -1 Then
+                    ' -1 is the address ListAllSlaves gives NMEA devices. Analox analyzers and
+                    ' thickness gauges are kept at -1 too, so the type is matched as well.
+                    If sensor.Type = SensorTypes.NmeaPos AndAlso sensor.Address = -1 Then
+                        If _capturedslaves.Contains(sensor) Then _capturedslaves.Remove(sensor)
                         _capturedslaves.Add(sensor)
                         sensor.Master = Me
                         Exit For
@@ -248,13 +249,11 @@ Public Class SerialHub
             End If
 
             Dim cygnusData As Object = Cygnus_GetReadings()
-            ' The boxed structure is never Nothing, so whenever this block runs the
-            ' thickness-gauge type is recorded and the first sensor with a matching address or
-            ' -1 is captured.
-            If cygnusData IsNot Nothing Then
+            ' Cygnus_GetReadings always returns a structure, so IsEmpty signals no gauge.
+            If Not cygnusData.IsEmpty Then
                 For Each sensor In sensors
-                    If _capturedslaves.Contains(sensor) Then _capturedslaves.Remove(sensor)
-                    If sensor.Address = cygnusData.Address OrElse sensor.Address = -1 Then
+                    If sensor.Type = SensorTypes.Cygnus AndAlso (sensor.Address = cygnusData.Address OrElse sensor.Address = -1) Then
+                        If _capturedslaves.Contains(sensor) Then _capturedslaves.Remove(sensor)
                         _capturedslaves.Add(sensor)
                         sensor.Master = Me
                         Exit For
@@ -581,8 +580,8 @@ Public Class SerialHub
         SyncLock Me
             allstring = SatSystems_SendReceive("*" & addr.ToString("X2") & ";RD;")
         End SyncLock
-        ' For a structure, Nothing is a zeroed GasAnalyzer_Data whose IsEmpty is False.
-        If allstring Is Nothing Then Return Nothing
+        ' A reply without the success marker gives no readings.
+        If allstring Is Nothing Then Return New GasAnalyzer_Data With {.IsEmpty = True}
 
         allstring = allstring.Replace(" bar", " bar O2").Replace(" %co2", " % CO2").Replace(" %o2", " % O2").Replace(" %rh", " % RH").Split(";")
 
@@ -703,7 +702,7 @@ Public Class SerialHub
         Dim placeholder = Chr(0) & Chr(0) & Chr(0) & Chr(0) & Chr(0)
         returndata.Date = Date.Now
         ' Bytes 9 to 12 of the reply form the serial number, read little-endian.
-        returndata.Serial = BitConverter.ToInt32(System.Text.ASCIIEncoding.ASCII.GetBytes(total), 9)
+        returndata.Serial = BitConverter.ToInt32(total.Select(Function(c) CByte(Asc(c))).ToArray, 9)
         ' Five zero characters at offset 26 mean no thickness value and give 0; otherwise
         ' those five characters parse as an invariant decimal, surrounding spaces allowed.
         returndata.Value = If(total.Substring(26, 5) = placeholder, 0, Double.Parse(total.Substring(26, 5), Globalization.NumberStyles.AllowLeadingWhite Or Globalization.NumberStyles.AllowTrailingWhite Or Globalization.NumberStyles.AllowDecimalPoint, Globalization.NumberFormatInfo.InvariantInfo))

@@ -82,4 +82,27 @@ Public Class SensorScanTests
         Assert.Equal(100.0F, SM_ScanningData.ScanProgress)
         Assert.False(SM_ScanningData.Scanning)
     End Sub
+
+    ''' <summary>
+    ''' A serial port that opens with no device on it: a gas analyzer and a GPS that get no answer
+    ''' stay Inactive. With no port that opens there is nothing to check.
+    ''' </summary>
+    <Fact>
+    Public Sub SensorsOnSilentPortStayInactive()
+        Dim port As String = IO.Ports.SerialPort.GetPortNames().FirstOrDefault()
+        If port Is Nothing Then Return
+        Using hub As New SerialHub(port, 9600, IO.Ports.Parity.None, 8, IO.Ports.StopBits.One)
+            Try
+                hub.Open()
+            Catch ex As Exception
+                Return
+            End Try
+            Dim sensors As ISensor() = {New GasAnalyzer(0, "Panel O2"), New PositioningDevice(-1, "Barge GPS")}
+            For Each sensor In sensors
+                sensor.Master = hub
+                sensor.ReadDataAsync().Wait()
+                Assert.Equal(DeviceStatus.Inactive, sensor.Status)
+            Next
+        End Using
+    End Sub
 End Class
