@@ -606,9 +606,10 @@ Public Class SerialHub
         returndata.Value4 = Double.Parse(valueStrings(3)(0), System.Globalization.NumberStyles.AllowDecimalPoint, System.Globalization.NumberFormatInfo.InvariantInfo)
         returndata.Unit4 = valueStrings(3)(1)
 
-        ' When the third-from-last field contains M it supplies both alarm values; otherwise
-        ' alarms come from the fourth-from-last field and muted alarms are 0.
-        returndata.Alarms = CUShort(If(allstring(allstring.Length - 3).Contains("M"), allstring(allstring.Length - 3).Split(" ")(0), allstring(allstring.Length - 4).Split(" ")(0)))
+        ' A muted-alarm field (with M), when present, is the third-from-last field and sits
+        ' between the alarms and the statuses; otherwise alarms are third from last and muted
+        ' alarms are 0.
+        returndata.Alarms = CUShort(If(allstring(allstring.Length - 3).Contains("M"), allstring(allstring.Length - 4).Split(" ")(0), allstring(allstring.Length - 3).Split(" ")(0)))
         returndata.MutedAlarms = CUShort(If(allstring(allstring.Length - 3).Contains("M"), allstring(allstring.Length - 3).Split(" ")(0), Nothing))
         ' Statuses is the first character of the second-to-last field.
         returndata.Statuses = CUShort(Integer.Parse(allstring(allstring.Length - 2)(0)))
