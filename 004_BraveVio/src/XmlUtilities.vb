@@ -30,8 +30,7 @@ Public Class XmlUtilities
         If parentnode Is Nothing OrElse String.IsNullOrWhiteSpace(childnodename) Then
             Return Nothing
         End If
-        Dim child As Xml.XmlNode = parentnode.SelectSingleNode(childnodename)
-        Return child
+        Return parentnode.SelectSingleNode(childnodename)
     End Function
 
     ''' <summary>
