@@ -86,9 +86,9 @@ Friend Class XmlFile_Cameras
                 End If
             End If
 
-            Dim node2 As Xml.XmlElement = cam.CreateXmlNode(Me.xmlDoc, NodeName)
-            If node2 IsNot Nothing Then
-                Me.xmlDoc.DocumentElement.AppendChild(node2)
+            Dim newnode As Xml.XmlElement = cam.CreateXmlNode(Me.xmlDoc, NodeName)
+            If newnode IsNot Nothing Then
+                Me.xmlDoc.DocumentElement.AppendChild(newnode)
                 SaveXmlDocument()
                 Return True                                     ' successfully appended
             End If
