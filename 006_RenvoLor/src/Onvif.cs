@@ -229,10 +229,10 @@ namespace RenvoLor
 				m_aISample = (ISampleGrabber)m_aSample;
 				m_graph.AddFilter(m_aSample, "Audio Sample");
 			}
-			IPin vRandor = DsFindPin.ByName(m_capture, "Video");
-			if (vRandor == null) return (int)ErrorType.Unspecified;
+			IPin vSrc = DsFindPin.ByName(m_capture, "Video");
+			if (vSrc == null) return (int)ErrorType.Unspecified;
 			IPin vGrabbIn = DsFindPin.ByDirection(m_vSample, PinDirection.Input, 0);
-			m_graph.Connect(vRandor, vGrabbIn);
+			m_graph.Connect(vSrc, vGrabbIn);
 			IPin vGrabbOut = DsFindPin.ByDirection(m_vSample, PinDirection.Output, 0);
 			IPin vDecodeIn = DsFindPin.ByDirection(m_vDecoder, PinDirection.Input, 0);
 			m_graph.Connect(vGrabbOut, vDecodeIn);
@@ -319,24 +319,24 @@ namespace RenvoLor
 					m_graph.AddFilter(m_aDump, "Audio Dump");
 				}
 			}
-			IPin vRandor = DsFindPin.ByName(m_capture, "Video");
-			if (vRandor == null) return (int)ErrorType.Unspecified;
+			IPin vSrc = DsFindPin.ByName(m_capture, "Video");
+			if (vSrc == null) return (int)ErrorType.Unspecified;
 			// The video grabber sits before the decoder, so the video callback gets the compressed
 			// stream, and the tee sends that same stream to the dump file.
 			IPin vGrabbIn	 = DsFindPin.ByDirection(m_vSample, PinDirection.Input, 0);
-			m_graph.Connect(vRandor, vGrabbIn);
+			m_graph.Connect(vSrc, vGrabbIn);
 			IPin vGrabbOut	= DsFindPin.ByDirection(m_vSample, PinDirection.Output, 0);
 			IPin vTeeIn		= DsFindPin.ByDirection(m_vTee, PinDirection.Input, 0);
 			m_graph.Connect(vGrabbOut, vTeeIn);
 			// The Infinite Pin Tee adds a new output pin only after its existing one is connected,
 			// so output 0 must be joined to the dump before output 1 can be found and given to the
 			// decoder.
-			IPin vTeeOut1	= DsFindPin.ByDirection(m_vTee, PinDirection.Output, 0);
+			IPin vTeeOut0	= DsFindPin.ByDirection(m_vTee, PinDirection.Output, 0);
 			IPin vDumpIn	= DsFindPin.ByDirection(m_vDump, PinDirection.Input, 0);
-			m_graph.Connect(vTeeOut1, vDumpIn);
-			IPin vTeeOut0	= DsFindPin.ByDirection(m_vTee, PinDirection.Output, 1);
+			m_graph.Connect(vTeeOut0, vDumpIn);
+			IPin vTeeOut1	= DsFindPin.ByDirection(m_vTee, PinDirection.Output, 1);
 			IPin vDecodeIn 	= DsFindPin.ByDirection(m_vDecoder, PinDirection.Input, 0);
-			m_graph.Connect(vTeeOut0, vDecodeIn);
+			m_graph.Connect(vTeeOut1, vDecodeIn);
 			IPin vDecodeOut	= DsFindPin.ByDirection(m_vDecoder, PinDirection.Output, 0);
 			m_vRenderer.FindPin(m_preview == Renderer.Evr ? "EVR Input0" : "VMR Input0", out IPin vRendIn);
 			m_graph.Connect(vDecodeOut, vRendIn);
@@ -458,8 +458,7 @@ namespace RenvoLor
 		//----------------------------------------------------------------------------------------------------------------------
 		public int ResizePreview(DsRect rect)
 		{
-			// -2 is the value of ErrorType.NotRunning.
-			if (!m_previewRunning) return -2;
+			if (!m_previewRunning) return (int)ErrorType.NotRunning;
 			switch (m_preview)
 			{
 				case Renderer.Vmr7: return m_vV7Ctrl.SetVideoPosition(null, rect);
