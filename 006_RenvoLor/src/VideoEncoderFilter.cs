@@ -117,8 +117,8 @@ namespace RenvoLor {
 
 
 
-            IMFMediaType _mediaTypeOut = null;
             IMFMediaType _mediaTypeIn = null;
+            IMFMediaType _mediaTypeOut = null;
 
             try {
                 int hr = (int)MFExtern.MFStartup(0x20070, MFStartup.Full);
@@ -137,50 +137,50 @@ namespace RenvoLor {
 
                 if (COMHelper.FAILED(hr)) return hr;
 
-                hr = (int)MFExtern.MFCreateMediaType(out _mediaTypeIn);
-
-                if (COMHelper.FAILED(hr)) return hr;
-
-                hr = (int)_mediaTypeIn.SetGUID(MFAttributesClsid.MF_MT_MAJOR_TYPE, MFMediaType.Video);
-
-                // This type is passed to AddStream, so it describes the encoded stream written to
-                // the file (H.264).
-                hr = (int)_mediaTypeIn.SetGUID(MFAttributesClsid.MF_MT_SUBTYPE, MFMediaType.H264);
-
-                hr = (int)_mediaTypeIn.SetUINT32(MFAttributesClsid.MF_MT_INTERLACE_MODE, (int)MFVideoInterlaceMode.Progressive);
-
-                hr = (int)MFExtern.MFSetAttributeSize(_mediaTypeIn, MFAttributesClsid.MF_MT_FRAME_SIZE, m_width, m_height);
-
-                // The frame rate is given as the ratio m_nFps/m_mFps, and both values are cast to
-                // int.
-                hr = (int)MFExtern.MFSetAttributeRatio(_mediaTypeIn, MFAttributesClsid.MF_MT_FRAME_RATE, (int)m_nFps, (int)m_mFps);
-
-                hr = (int)MFExtern.MFSetAttributeRatio(_mediaTypeIn, MFAttributesClsid.MF_MT_PIXEL_ASPECT_RATIO, 1, 1);
-
-                hr = (int)m_sink.AddStream(_mediaTypeIn, out m_videoIdx);
-
-                if (COMHelper.FAILED(hr)) return hr;
-
-
                 hr = (int)MFExtern.MFCreateMediaType(out _mediaTypeOut);
 
                 if (COMHelper.FAILED(hr)) return hr;
 
                 hr = (int)_mediaTypeOut.SetGUID(MFAttributesClsid.MF_MT_MAJOR_TYPE, MFMediaType.Video);
 
-                // This type is passed to SetInputMediaType, so it describes the uncompressed RGB24
-                // frames handed to WriteSample.
-                hr = (int)_mediaTypeOut.SetGUID(MFAttributesClsid.MF_MT_SUBTYPE, MFMediaType.RGB24);
+                // This type is passed to AddStream, so it describes the encoded stream written to
+                // the file (H.264).
+                hr = (int)_mediaTypeOut.SetGUID(MFAttributesClsid.MF_MT_SUBTYPE, MFMediaType.H264);
 
                 hr = (int)_mediaTypeOut.SetUINT32(MFAttributesClsid.MF_MT_INTERLACE_MODE, (int)MFVideoInterlaceMode.Progressive);
 
                 hr = (int)MFExtern.MFSetAttributeSize(_mediaTypeOut, MFAttributesClsid.MF_MT_FRAME_SIZE, m_width, m_height);
 
+                // The frame rate is given as the ratio m_nFps/m_mFps, and both values are cast to
+                // int.
                 hr = (int)MFExtern.MFSetAttributeRatio(_mediaTypeOut, MFAttributesClsid.MF_MT_FRAME_RATE, (int)m_nFps, (int)m_mFps);
 
                 hr = (int)MFExtern.MFSetAttributeRatio(_mediaTypeOut, MFAttributesClsid.MF_MT_PIXEL_ASPECT_RATIO, 1, 1);
 
-                hr = (int)m_sink.SetInputMediaType(m_videoIdx, _mediaTypeOut, null);
+                hr = (int)m_sink.AddStream(_mediaTypeOut, out m_videoIdx);
+
+                if (COMHelper.FAILED(hr)) return hr;
+
+
+                hr = (int)MFExtern.MFCreateMediaType(out _mediaTypeIn);
+
+                if (COMHelper.FAILED(hr)) return hr;
+
+                hr = (int)_mediaTypeIn.SetGUID(MFAttributesClsid.MF_MT_MAJOR_TYPE, MFMediaType.Video);
+
+                // This type is passed to SetInputMediaType, so it describes the uncompressed RGB24
+                // frames handed to WriteSample.
+                hr = (int)_mediaTypeIn.SetGUID(MFAttributesClsid.MF_MT_SUBTYPE, MFMediaType.RGB24);
+
+                hr = (int)_mediaTypeIn.SetUINT32(MFAttributesClsid.MF_MT_INTERLACE_MODE, (int)MFVideoInterlaceMode.Progressive);
+
+                hr = (int)MFExtern.MFSetAttributeSize(_mediaTypeIn, MFAttributesClsid.MF_MT_FRAME_SIZE, m_width, m_height);
+
+                hr = (int)MFExtern.MFSetAttributeRatio(_mediaTypeIn, MFAttributesClsid.MF_MT_FRAME_RATE, (int)m_nFps, (int)m_mFps);
+
+                hr = (int)MFExtern.MFSetAttributeRatio(_mediaTypeIn, MFAttributesClsid.MF_MT_PIXEL_ASPECT_RATIO, 1, 1);
+
+                hr = (int)m_sink.SetInputMediaType(m_videoIdx, _mediaTypeIn, null);
 
                 if (COMHelper.FAILED(hr)) return hr;
 
@@ -188,10 +188,10 @@ namespace RenvoLor {
 
                 return hr;
             } finally {
-                if (_mediaTypeOut != null)
-                    Marshal.ReleaseComObject(_mediaTypeOut);
                 if (_mediaTypeIn != null)
                     Marshal.ReleaseComObject(_mediaTypeIn);
+                if (_mediaTypeOut != null)
+                    Marshal.ReleaseComObject(_mediaTypeOut);
             }
         }
 
