@@ -134,12 +134,12 @@ namespace RenvoLor {
                 _bitmapIn.RotateFlip(System.Drawing.RotateFlipType.Rotate180FlipX);
 
 
-                System.Drawing.Graphics Graph2 = System.Drawing.Graphics.FromImage(_bitmapOut);
-                Graph2.DrawImageUnscaledAndClipped(_bitmapIn, new System.Drawing.Rectangle(0, 0, _bitmapIn.Width, _bitmapIn.Height));
+                System.Drawing.Graphics GraphOut = System.Drawing.Graphics.FromImage(_bitmapOut);
+                GraphOut.DrawImageUnscaledAndClipped(_bitmapIn, new System.Drawing.Rectangle(0, 0, _bitmapIn.Width, _bitmapIn.Height));
 
 
 
-                Graph2.Dispose();
+                GraphOut.Dispose();
                 _bitmapOut.Dispose();
                 _bitmapIn.Dispose();
 
