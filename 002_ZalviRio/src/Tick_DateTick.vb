@@ -7,11 +7,9 @@ Friend Class Tick_DateTick
         Try
             ' Values outside the DateTime range throw here and leave an empty label.
             Dim dt As New Date(dateticks)
-            Dim td = New TimeSpan(1, 0, 0, 0)
-            Dim tdticks = td.Ticks
             ' Spans under one day show the time only. The "/" and ":" follow the current culture's
             ' separators.
-            If axisSpan < tdticks Then
+            If axisSpan < TimeSpan.TicksPerDay Then
                 _Label = dt.ToString("HH:mm:ss")
             Else
                 _Label = dt.ToString("MM/dd HH:mm:ss")

@@ -5,9 +5,7 @@ Friend Class Tick_OADate
         Try
             Dim dt As DateTime = Date.FromOADate(oadate)
             ' One month after OA date zero is 31 days, so spans under 31 days show only the time.
-            Dim t1 As DateTime = Date.FromOADate(0).AddMonths(1)
-            Dim d1 As Double = t1.ToOADate
-            If axisSpan < d1 Then 'less than a month
+            If axisSpan < Date.FromOADate(0).AddMonths(1).ToOADate Then 'less than a month
                 _Label = dt.ToString("HH:mm:ss")
             Else
                 _Label = dt.ToString("MM/dd HH:mm:ss")
