@@ -297,11 +297,11 @@ Public Class WinChart
                     Me.Chart.ChartAreas(0).AxisY.Interval = [Double].NaN
                 Else
                     ' define Y value intervals at integer values e.g. 2, 5, 10, 50
-                    Dim yopsinvl As Double = Math.Ceiling(yrange / 8) ' interval
-                    Dim yopsnum As Double = Math.Ceiling(yrange / yopsinvl) 'number of lines
-                    Me.Chart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(y2 + yopsinvl)
-                    Me.Chart.ChartAreas(0).AxisY.Minimum = Me.Chart.ChartAreas(0).AxisY.Maximum - (yopsnum + 2) * yopsinvl
-                    Me.Chart.ChartAreas(0).AxisY.Interval = yopsinvl
+                    Dim yinterval As Double = Math.Ceiling(yrange / 8)
+                    Dim ylinecount As Double = Math.Ceiling(yrange / yinterval)
+                    Me.Chart.ChartAreas(0).AxisY.Maximum = Math.Ceiling(y2 + yinterval)
+                    Me.Chart.ChartAreas(0).AxisY.Minimum = Me.Chart.ChartAreas(0).AxisY.Maximum - (ylinecount + 2) * yinterval
+                    Me.Chart.ChartAreas(0).AxisY.Interval = yinterval
                 End If
             Else
                 Me.Chart.ChartAreas(0).AxisY.Minimum = y1
