@@ -251,20 +251,20 @@ Public Class WinChart
     Public Sub ZoomAuto() Implements IAxChart.ZoomAuto
         Me.zoomedseries = Nothing
         Me.customzoom = False
-        Dim x1 As Double = [Double].NaN
-        Dim x2 As Double = [Double].NaN
-        Dim y1 As Double = [Double].NaN
-        Dim y2 As Double = [Double].NaN
+        Dim x1 As Double = Double.NaN
+        Dim x2 As Double = Double.NaN
+        Dim y1 As Double = Double.NaN
+        Dim y2 As Double = Double.NaN
         Me.Zoom(x1, x2, y1, y2, True)
     End Sub
     Public Sub ZoomCustom() Implements IAxChart.ZoomCustom
         Me.zoomedseries = Nothing
         Me.customzoom = True
         Dim basetime As Date = DateTime.FromOADate(Me.DefaultXValue)
-        Dim x1 As Double = [Double].NaN
-        Dim x2 As Double = [Double].NaN
-        Dim y1 As Double = [Double].NaN
-        Dim y2 As Double = [Double].NaN
+        Dim x1 As Double = Double.NaN
+        Dim x2 As Double = Double.NaN
+        Dim y1 As Double = Double.NaN
+        Dim y2 As Double = Double.NaN
         ' An Auto flag leaves that limit NaN, so the chart scales it.
         If Me.DefaultXminAuto = False Then x1 = basetime.AddMinutes(Me.DefaultXminValue).ToOADate
         If Me.DefaultXmaxAuto = False Then x2 = basetime.AddMinutes(Me.DefaultXmaxValue).ToOADate
@@ -281,11 +281,11 @@ Public Class WinChart
         If Not Me.last_y1 = y1 Then Me.last_y1 = y1 : axischanged = True
         If Not Me.last_y2 = y2 Then Me.last_y2 = y2 : axischanged = True
         If axischanged = False Then Exit Sub
-        If [Double].IsNaN(y1) Or [Double].IsNaN(y2) Then
+        If Double.IsNaN(y1) Or Double.IsNaN(y2) Then
             'set y auto
             Me.Chart.ChartAreas(0).AxisY.Minimum = y1
             Me.Chart.ChartAreas(0).AxisY.Maximum = y2
-            Me.Chart.ChartAreas(0).AxisY.Interval = [Double].NaN
+            Me.Chart.ChartAreas(0).AxisY.Interval = Double.NaN
         Else
             If intervalauto Then
                 Dim yrange = (y2 - y1)
@@ -294,7 +294,7 @@ Public Class WinChart
                 If yrange < 1 Then
                     Me.Chart.ChartAreas(0).AxisY.Minimum = y1 - 0.5
                     Me.Chart.ChartAreas(0).AxisY.Maximum = y2 + 0.5
-                    Me.Chart.ChartAreas(0).AxisY.Interval = [Double].NaN
+                    Me.Chart.ChartAreas(0).AxisY.Interval = Double.NaN
                 Else
                     ' define Y value intervals at integer values e.g. 2, 5, 10, 50
                     Dim yinterval As Double = Math.Ceiling(yrange / 8)
@@ -311,7 +311,7 @@ Public Class WinChart
                 Else
                     Me.Chart.ChartAreas(0).AxisY.Maximum = y2
                 End If
-                Me.Chart.ChartAreas(0).AxisY.Interval = [Double].NaN
+                Me.Chart.ChartAreas(0).AxisY.Interval = Double.NaN
             End If
         End If
         Me.Chart.ChartAreas(0).AxisX.Minimum = x1
@@ -325,7 +325,7 @@ Public Class WinChart
         Else
             Me.Chart.ChartAreas(0).AxisX.Maximum = x2
         End If
-        Me.Chart.ChartAreas(0).AxisX.Interval = [Double].NaN
+        Me.Chart.ChartAreas(0).AxisX.Interval = Double.NaN
     End Sub
     Public Sub SaveToFile(ByVal filename As String) Implements IAxChart.SaveToFile
         ' Always JPEG, whatever extension the file name has.
