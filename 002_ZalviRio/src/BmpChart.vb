@@ -295,10 +295,10 @@ Public Class BmpChart
     Private Sub Render(redrawframe As Boolean)
 
         If redrawframe = True Then fig.FrameRedraw() Else fig.GraphClear()
-        For Each pspoint As AxSeries In displayedserieslist
+        For Each series As AxSeries In displayedserieslist
             ' A line needs two points, so shorter series are skipped here and in SaveToFile.
-            If pspoint IsNot Nothing = True AndAlso pspoint.Points.Count > 1 = True Then
-                fig.DrawLines(pspoint.Points)
+            If series IsNot Nothing = True AndAlso series.Points.Count > 1 = True Then
+                fig.DrawLines(series.Points)
             End If
         Next
 
