@@ -279,20 +279,20 @@ Friend Class Depthmeter
 
                 ' Logging runs only when SM_RawData is set.
                 If SM_RawData <> String.Empty Then
-                    Dim cfline As String = Nothing
-                    Dim cfdata As String = ""
+                    Dim csvline As String = Nothing
+                    Dim csvdata As String = ""
 
                     ' Data logging
                     Try
                         ' Commas are replaced because cultures with a comma decimal separator
                         ' would otherwise split values across CSV columns. The logged pressure is
                         ' the smoothed mean.
-                        cfdata = cfdata & Replace(_Pressure.ToString, ",", ".") & "," & Replace(_surfacereference.ToString, ",", ".") & "," & Replace(_Temperature.ToString, ",", ".")
+                        csvdata = csvdata & Replace(_Pressure.ToString, ",", ".") & "," & Replace(_surfacereference.ToString, ",", ".") & "," & Replace(_Temperature.ToString, ",", ".")
                     Catch ex As Exception : End Try
 
                     ' Date and time are written to separate CSV columns.
                     Dim date_string As String = Now.ToString("yyyy-MM-dd") & "," & Now.ToString("HH:mm:ss")
-                    cfline = date_string & ", " & cfdata & Environment.NewLine
+                    csvline = date_string & ", " & csvdata & Environment.NewLine
 
                     Try
                         ' Checking that the folder exists
@@ -300,7 +300,7 @@ Friend Class Depthmeter
                         ' SM_RawData is concatenated directly, so it must end with a path
                         ' separator. Each day and address gets its own file, for example
                         ' "yyyy-MM-dd_Sensor5.csv" for address 5.
-                        File.AppendAllText(SM_RawData & Now.ToString("yyyy-MM-dd") & "_Sensor" & Address.ToString & ".csv", cfline, System.Text.Encoding.Default)
+                        File.AppendAllText(SM_RawData & Now.ToString("yyyy-MM-dd") & "_Sensor" & Address.ToString & ".csv", csvline, System.Text.Encoding.Default)
                     Catch ex As Exception : End Try
                 End If
 

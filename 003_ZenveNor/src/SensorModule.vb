@@ -333,8 +333,8 @@ Public Module SensorModule
         Get
             Dim result As New List(Of IDepthmeter)
             SyncLock depthmeterslock
-                For Each rf As IDepthmeter In depthmeters
-                    result.Add(rf)
+                For Each dm As IDepthmeter In depthmeters
+                    result.Add(dm)
                 Next
             End SyncLock
             Return result.AsReadOnly
@@ -345,8 +345,8 @@ Public Module SensorModule
         Get
             Dim result As New List(Of IGasAnalyzer)
             SyncLock gasanalyzerslock
-                For Each rf As IGasAnalyzer In gasanalyzers
-                    result.Add(rf)
+                For Each ga As IGasAnalyzer In gasanalyzers
+                    result.Add(ga)
                 Next
             End SyncLock
             Return result.AsReadOnly
@@ -357,8 +357,8 @@ Public Module SensorModule
         Get
             Dim result As New List(Of IPositioningDevice)
             SyncLock positioningdeviceslock
-                For Each rf As IPositioningDevice In positioningdevices
-                    result.Add(rf)
+                For Each pd As IPositioningDevice In positioningdevices
+                    result.Add(pd)
                 Next
             End SyncLock
             Return result.AsReadOnly
@@ -369,8 +369,8 @@ Public Module SensorModule
         Get
             Dim result As New List(Of IThicknessGauge)
             SyncLock thicknessgaugeslock
-                For Each rf As IThicknessGauge In thicknessgauges
-                    result.Add(rf)
+                For Each tg As IThicknessGauge In thicknessgauges
+                    result.Add(tg)
                 Next
             End SyncLock
             Return result.AsReadOnly
@@ -399,42 +399,42 @@ Public Module SensorModule
         ' With no serial ports present, StepSize stays at 100.
         SM_ScanningData.StepSize = 100
         If SerialPort.GetPortNames.Count > 0 Then
-            Dim totalscanpercentage As Integer = 0
+            Dim totalweight As Integer = 0
             ' The weights set each type's share of the progress bar. A type not listed adds
             ' nothing to the divisor. Nothing scans every type, as ListAllSlaves does.
             For Each type_i As SensorTypes In If(type, [Enum].GetValues(GetType(SensorTypes)))
                 Select Case type_i
                     Case SensorTypes.Analox, SensorTypes.Cygnus, SensorTypes.NmeaPos
-                        totalscanpercentage += 1
+                        totalweight += 1
                     Case SensorTypes.Keller
-                        totalscanpercentage += 99
+                        totalweight += 99
                     Case SensorTypes.SatSystems
-                        totalscanpercentage += 254
+                        totalweight += 254
                 End Select
             Next
             ' Each port gets an equal share of 100 percent, split again by the summed type
             ' weights. For example, 2 ports scanned for Keller and Analox give 100 / 2 / (99 + 1)
             ' = 0.5 per step.
-            SM_ScanningData.StepSize = 100 / SerialPort.GetPortNames.Count / totalscanpercentage
+            SM_ScanningData.StepSize = 100 / SerialPort.GetPortNames.Count / totalweight
         End If
 
-        For Each PortNameS In SerialPort.GetPortNames
+        For Each portname In SerialPort.GetPortNames
 
             Dim targethub As SerialHub = Nothing
-            ' candispose is True only for a hub already in serialhubs. A hub opened during this
+            ' keepopen is True only for a hub already in serialhubs. A hub opened during this
             ' scan passes False.
-            Dim candispose As Boolean = False
+            Dim keepopen As Boolean = False
             For Each hub In serialhubs
-                If (hub.PortName = PortNameS) Then
+                If (hub.PortName = portname) Then
                     targethub = hub
-                    candispose = True
+                    keepopen = True
                     Exit For
                 End If
             Next
 
             If targethub Is Nothing Then
                 ' Every port is probed at 9600 baud, 8 data bits, no parity and one stop bit.
-                targethub = New SerialHub(PortNameS, 9600, Parity.None, 8, StopBits.One)
+                targethub = New SerialHub(portname, 9600, Parity.None, 8, StopBits.One)
                 ' Opening runs on a worker thread so the UI thread is not blocked. A port that
                 ' fails to open is skipped for this scan.
                 Dim success As Boolean = Await Task.Run(Function()
@@ -454,7 +454,7 @@ Public Module SensorModule
                                    Try
                                        ' Exceptions from the slave listing are swallowed. Whether
                                        ' the hub is kept is still decided from HubTypes below.
-                                       targethub.ListAllSlaves(sensors, candispose, type, SM_ScanningData)
+                                       targethub.ListAllSlaves(sensors, keepopen, type, SM_ScanningData)
                                    Catch ex As Exception
 
                                    End Try
@@ -528,15 +528,15 @@ Public Module SensorModule
             If hubdetector_countdown > 0 Then hubdetector_countdown -= 1
             If hubdetector_countdown = 0 Then
                 'Captures all slaves that un-selected their hub
-                For Each PortNameS In SerialPort.GetPortNames
+                For Each portname In SerialPort.GetPortNames
                     Dim targethub As SerialHub = Nothing
                     For Each hub In serialhubs
                         ' There is no Exit For here, so if several hubs share a port name the last
                         ' one wins.
-                        If (hub.PortName = PortNameS) Then targethub = hub
+                        If (hub.PortName = portname) Then targethub = hub
                     Next
                     If targethub Is Nothing Then
-                        targethub = New SerialHub(PortNameS, 9600, Parity.None, 8, StopBits.One)
+                        targethub = New SerialHub(portname, 9600, Parity.None, 8, StopBits.One)
                         Dim success As Boolean = Await Task.Run(Function()
                                                                     Try
                                                                         targethub.Open()
