@@ -104,10 +104,10 @@ Public Class SerialHub
     ''' Cygnus callers seed it with &amp;HFFFF; when initial is omitted it starts at 0, as the
     ''' SatSystems exchange uses.
     ''' </summary>
-    Private Function Crc16(ByVal buffer() As Byte, ByVal offset As Integer, ByVal bteCount As Integer, Optional ByVal initial As UInt16 = Nothing) As Byte()
+    Private Function Crc16(ByVal buffer() As Byte, ByVal offset As Integer, ByVal byteCount As Integer, Optional ByVal initial As UInt16 = Nothing) As Byte()
         Dim dirty As Boolean
         Dim crc_result = initial
-        For bcount As Integer = 0 To bteCount - 1
+        For bcount As Integer = 0 To byteCount - 1
             crc_result = CUShort(crc_result Xor buffer(offset + bcount))
             For jcount As Integer = 0 To 7
                 If (crc_result Mod 2) = 1 Then dirty = True Else dirty = False
@@ -120,11 +120,11 @@ Public Class SerialHub
         Return New Byte() {CByte(crc_result >> 8), CByte(crc_result And &HFF)}
     End Function
 
-    Private Function Modbus_SendReceive(ByVal sndBuffer() As Byte, ByVal expectedRecieveBytes As Integer) As Byte()
-        Dim recieveLenght As Integer = 0
-        Dim recieveBuffer() As Byte
+    Private Function Modbus_SendReceive(ByVal sndBuffer() As Byte, ByVal expectedReceiveBytes As Integer) As Byte()
+        Dim receiveLength As Integer = 0
+        Dim receiveBuffer() As Byte
         Dim startIndex As Integer = 0
-        Dim timeoutCount As Integer = 0
+        Dim receivedCount As Integer = 0
         Dim crbuffer(sndBuffer.Length + 2 - 1) As Byte
         Dim crc As Byte() = Crc16(sndBuffer, 0, sndBuffer.Length, &HFFFF)
         For c As Integer = 0 To sndBuffer.Length - 1
@@ -134,34 +134,34 @@ Public Class SerialHub
         crbuffer(crbuffer.Length - 1) = crc(1)
         ' The reply is address, function code, payload and two CRC bytes.
         ' Keller_InitializeSlave asks for 6 payload bytes, so 10 are read.
-        recieveLenght = expectedRecieveBytes + 4
-        recieveBuffer = New Byte(recieveLenght - 1) {}
+        receiveLength = expectedReceiveBytes + 4
+        receiveBuffer = New Byte(receiveLength - 1) {}
         SyncLock Me
             ' Discards stale input so the reply is not shifted by leftover bytes.
             ReadExisting()
             Write(crbuffer, 0, crbuffer.Length)
             Thread.Sleep(1)
-            timeoutCount = 0
+            receivedCount = 0
             ' A ReadTimeout ends the read quietly with a short buffer; the CRC check over the
             ' full expected length below is what turns a missing or partial reply into an
             ' exception.
             Try
-                While timeoutCount < recieveLenght
-                    recieveBuffer(timeoutCount) = CByte(ReadByte())
-                    timeoutCount += 1
+                While receivedCount < receiveLength
+                    receiveBuffer(receivedCount) = CByte(ReadByte())
+                    receivedCount += 1
                 End While
             Catch ex As Exception
             End Try
 
         End SyncLock
 
-        crc = Crc16(recieveBuffer, startIndex, recieveLenght - 2 - startIndex, &HFFFF)
-        If crc(0) <> recieveBuffer(recieveLenght - 2) OrElse crc(1) <> recieveBuffer(recieveLenght - 1) Then Throw New Exception
+        crc = Crc16(receiveBuffer, startIndex, receiveLength - 2 - startIndex, &HFFFF)
+        If crc(0) <> receiveBuffer(receiveLength - 2) OrElse crc(1) <> receiveBuffer(receiveLength - 1) Then Throw New Exception
 
         ' A function code with the high bit set is an exception reply whose third byte is the
         ' code. Codes other than those listed fall through and are returned as data.
-        If recieveBuffer(startIndex + 1) > &H7F Then
-            Select Case recieveBuffer(startIndex + 2)
+        If receiveBuffer(startIndex + 1) > &H7F Then
+            Select Case receiveBuffer(startIndex + 2)
                 Case 1
                     Throw New KellerFunctionException
                 Case 2
@@ -174,9 +174,9 @@ Public Class SerialHub
 
         End If
 
-        Dim returnBuffer(expectedRecieveBytes - 1) As Byte
-        For cont = startIndex + 2 To recieveLenght - 3
-            returnBuffer(cont - startIndex - 2) = recieveBuffer(cont)
+        Dim returnBuffer(expectedReceiveBytes - 1) As Byte
+        For cont = startIndex + 2 To receiveLength - 3
+            returnBuffer(cont - startIndex - 2) = receiveBuffer(cont)
         Next
 
         Return returnBuffer
@@ -418,33 +418,33 @@ Public Class SerialHub
     Friend Sub Keller_InitializeSlave(ByVal addr As UShort)
         ' The address goes in as one byte, so values above 255 fail to convert; the scan only
         ' uses 1 to 99.
-        Dim n() As Byte = {addr, 48}
-        Modbus_SendReceive(n, 6)
+        Dim request() As Byte = {addr, 48}
+        Modbus_SendReceive(request, 6)
     End Sub
 
     Friend Function Keller_GetReading(ByVal addr As UShort, ByVal chan As UShort) As Double
-        Dim b() As Byte = Nothing
+        Dim reply() As Byte = Nothing
         Try
-            b = Modbus_SendReceive({addr, 73, chan}, 5)
+            reply = Modbus_SendReceive({addr, 73, chan}, 5)
         Catch ex As Exception
             ' Only an initialization error gets one re-initialize and retry; any other failure
-            ' leaves b Nothing and yields NaN.
+            ' leaves reply Nothing and yields NaN.
             If TypeOf ex Is KellerInitializationException Then
                 Keller_InitializeSlave(addr)
-                b = Modbus_SendReceive({addr, 73, chan}, 5)
+                reply = Modbus_SendReceive({addr, 73, chan}, 5)
             End If
         End Try
-        If b Is Nothing Then Return Double.NaN
+        If reply Is Nothing Then Return Double.NaN
 
-        ' Reversing puts the trailing status byte at b(0) and leaves the four float bytes in
-        ' b(1..4) in the order BitConverter.ToSingle reads them.
-        Array.Reverse(b)
-        Dim bits = New Collections.BitArray(New Byte() {b(0)})
+        ' Reversing puts the trailing status byte at reply(0) and leaves the four float bytes in
+        ' reply(1..4) in the order BitConverter.ToSingle reads them.
+        Array.Reverse(reply)
+        Dim bits = New Collections.BitArray(New Byte() {reply(0)})
         ' A set bit for the requested channel, or bit 7, marks the reading invalid. chan must
         ' be below 8 or the BitArray index throws.
         If bits(chan) = True OrElse bits(7) = True Then Return Double.NaN
 
-        Return Math.Round(BitConverter.ToSingle(b, 1), 7)
+        Return Math.Round(BitConverter.ToSingle(reply, 1), 7)
     End Function
 
 #End Region
@@ -785,12 +785,12 @@ Public Class SerialHub
 
         ' Frames are sent blind: no reply is read and write errors are swallowed, so a setting
         ' the gauge missed gives no sign.
-        Dim o() As Byte = {2, &H55, &H55, 4, &H80, &HA, &H0, &H0}
-        o(7) = CType(If(Imperial = True, 1, 0), Byte)
-        Dim crc() As Byte = Crc16(o, 0, o.Length, &HFFFF)
+        Dim frame() As Byte = {2, &H55, &H55, 4, &H80, &HA, &H0, &H0}
+        frame(7) = CType(If(Imperial = True, 1, 0), Byte)
+        Dim crc() As Byte = Crc16(frame, 0, frame.Length, &HFFFF)
         SyncLock Me
             Try
-                Write(o.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, o.Length + 2)
+                Write(frame.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, frame.Length + 2)
             Catch
             End Try
 
@@ -799,32 +799,32 @@ Public Class SerialHub
 
         ' Velocity goes little-endian; MildCortenSteel 2331 = &H091B sends &H1B, &H09.
         Dim bytes = BitConverter.GetBytes(Velocity)
-        o = {2, &H55, &H55, 2, &H80, &HB, &H0, bytes(0), bytes(1)}
-        crc = Crc16(o, 0, o.Length, &HFFFF)
+        frame = {2, &H55, &H55, 2, &H80, &HB, &H0, bytes(0), bytes(1)}
+        crc = Crc16(frame, 0, frame.Length, &HFFFF)
         SyncLock Me
             Try
-                Write(o.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, o.Length + 2)
+                Write(frame.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, frame.Length + 2)
             Catch
             End Try
 
         End SyncLock
 
-        o = {2, &H55, &H55, 5, &H80, &HA, &H0, CByte(Range)}
-        crc = Crc16(o, 0, o.Length, &HFFFF)
+        frame = {2, &H55, &H55, 5, &H80, &HA, &H0, CByte(Range)}
+        crc = Crc16(frame, 0, frame.Length, &HFFFF)
         SyncLock Me
             Try
-                Write(o.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, o.Length + 2)
+                Write(frame.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, frame.Length + 2)
             Catch
             End Try
 
         End SyncLock
 
-        o = {2, &H55, &H55, 3, &H80, &HA, &H0, &H0}
-        o(7) = CType(If(DeepCoat = True, 1, 0), Byte)
-        crc = Crc16(o, 0, o.Length, &HFFFF)
+        frame = {2, &H55, &H55, 3, &H80, &HA, &H0, &H0}
+        frame(7) = CType(If(DeepCoat = True, 1, 0), Byte)
+        crc = Crc16(frame, 0, frame.Length, &HFFFF)
         SyncLock Me
             Try
-                Write(o.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, o.Length + 2)
+                Write(frame.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, frame.Length + 2)
             Catch
             End Try
 
@@ -832,21 +832,21 @@ Public Class SerialHub
 
         ' Probe codes go the same way; S2C &H200 sends &H00, &H02.
         bytes = BitConverter.GetBytes(CType(Probe, Short))
-        o = {2, &H55, &H55, &H12, &H80, &HB, &H0, bytes(0), bytes(1)}
-        crc = Crc16(o, 0, o.Length, &HFFFF)
+        frame = {2, &H55, &H55, &H12, &H80, &HB, &H0, bytes(0), bytes(1)}
+        crc = Crc16(frame, 0, frame.Length, &HFFFF)
         SyncLock Me
             Try
-                Write(o.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, o.Length + 2)
+                Write(frame.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, frame.Length + 2)
             Catch
             End Try
 
         End SyncLock
 
-        o = {2, &H55, &H55, &HE, &H80, &HA, &H0, CByte(Echo)}
-        crc = Crc16(o, 0, o.Length, &HFFFF)
+        frame = {2, &H55, &H55, &HE, &H80, &HA, &H0, CByte(Echo)}
+        crc = Crc16(frame, 0, frame.Length, &HFFFF)
         SyncLock Me
             Try
-                Write(o.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, o.Length + 2)
+                Write(frame.Concat(New Byte() {crc(1), crc(0)}).ToArray, 0, frame.Length + 2)
             Catch
             End Try
 
