@@ -69,25 +69,24 @@ Friend Class PositioningDevice
             ' Check variables 
             ' Then read actual values
             ' ==================================
-            Dim retvalue As Object
+            Dim readings As Object
             Dim readerror As Boolean = False
-            Dim e As System.Exception
             Try
                 ' EXECUTE NEW READING
-                retvalue = Await Me.ReadValuesAsync()
-            Catch e
-                retvalue = Nothing
+                readings = Await Me.ReadValuesAsync()
+            Catch ex As Exception
+                readings = Nothing
             End Try
             ' A Nothing result covers both a caught exception and a device type other than
-            ' NmeaPos, which leaves bridgeRetValue unset. Both count as a read error.
-            If retvalue Is Nothing Then readerror = True
+            ' NmeaPos, which leaves readings unset. Both count as a read error.
+            If readings Is Nothing Then readerror = True
             ' Check result
             If Not readerror Then
                 readerrors = 0
                 ' SUCCESS: New reading was succesfull
                 Me._ReadingTimeStamp = Now
                 ' Copy readings to local variable
-                For Each item In retvalue
+                For Each item In readings
                     Select Case True
                         Case TypeOf item Is NmeaParser.NmeaGpsFixedData
                             Me._FixedData = CType(item, NmeaParser.NmeaGpsFixedData)
@@ -128,16 +127,16 @@ Friend Class PositioningDevice
         ' The hub is queried on a thread-pool thread, so the awaiting caller is not blocked by the
         ' serial read.
         Return Task.Run(Function()
-                            Dim bridgeRetValue As Object
+                            Dim readings As Object
                             Try
                                 ' CHECK FOR SENSORTYPE AND HANDLING ADAPTERS
                                 If Me._Type = SensorTypes.NmeaPos Then
-                                    bridgeRetValue = Master.Nmea_GetReadings
+                                    readings = Master.Nmea_GetReadings
                                 End If
                             Catch ex As Exception
-                                bridgeRetValue = Nothing
+                                readings = Nothing
                             End Try
-                            Return bridgeRetValue
+                            Return readings
                         End Function
                         )
     End Function
