@@ -73,7 +73,7 @@ Friend Class GasAnalyzerSimulation
 
     Private filtereddata As New FilteredData
 
-    Private Sub DepthmeterSimulation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
+    Private Sub GasAnalyzerSimulation_Load(sender As Object, e As EventArgs) Handles MyBase.Load
         For Each ctl As Control In TableLayoutPanel1.Controls
             If TypeOf ctl Is NumericUpDown Then
                 AddHandler ctl.MouseWheel, AddressOf Ctl_MouseWheel
@@ -110,26 +110,26 @@ Friend Class GasAnalyzerSimulation
     Friend Function ReadDataAsync() As System.Threading.Tasks.Task Implements ISensor.ReadDataAsync
         ' Reads the controls directly, so call this on the thread that owns the form. All inputs
         ' are read before any property is set, so NewReading sees one consistent set.
-        Dim _val1 As Double = NUD_Value1.Value
-        Dim _val2 As Double = NUD_Value2.Value
-        Dim _val3 As Double = NUD_Value3.Value
-        Dim _val4 As Double = NUD_Value4.Value
+        Dim newvalue1 As Double = NUD_Value1.Value
+        Dim newvalue2 As Double = NUD_Value2.Value
+        Dim newvalue3 As Double = NUD_Value3.Value
+        Dim newvalue4 As Double = NUD_Value4.Value
 
 
-        Dim _unittext1 As String = Tb_Unit1.Text
-        Dim _unittext2 As String = Tb_Unit2.Text
-        Dim _unittext3 As String = Tb_Unit3.Text
-        Dim _unittext4 As String = Tb_Unit4.Text
+        Dim newunit1 As String = Tb_Unit1.Text
+        Dim newunit2 As String = Tb_Unit2.Text
+        Dim newunit3 As String = Tb_Unit3.Text
+        Dim newunit4 As String = Tb_Unit4.Text
 
-        _Value1 = _val1
-        _Value2 = _val2
-        _Value3 = _val3
-        _Value4 = _val4
+        _Value1 = newvalue1
+        _Value2 = newvalue2
+        _Value3 = newvalue3
+        _Value4 = newvalue4
 
-        _Unit1 = _unittext1
-        _Unit2 = _unittext2
-        _Unit3 = _unittext3
-        _Unit4 = _unittext4
+        _Unit1 = newunit1
+        _Unit2 = newunit2
+        _Unit3 = newunit3
+        _Unit4 = newunit4
 
 
         ' No event data is passed; handlers read the values from the sender's properties.
@@ -174,29 +174,20 @@ Friend Class GasAnalyzerSimulation
         Else
             ' A node that is not an XmlElement throws InvalidCastException here, so
             ' XmlLoadingFailed is never set for it.
-            Dim ne As Xml.XmlElement = node
-
-            ID = XmlUtilities.LoadElement_String(ne, NameOf(ID), Nothing)
-            node = ne
-
-            ne = node
-            DeviceName = XmlUtilities.LoadElement_String(ne, {"Name", NameOf(DeviceName)}, Nothing)
-            node = ne
-
-            ne = node
-            _Address = XmlUtilities.LoadElement_Integer(ne, NameOf(Address), 0)
-            node = ne
+            ID = XmlUtilities.LoadElement_String(node, NameOf(ID), Nothing)
+            DeviceName = XmlUtilities.LoadElement_String(node, {"Name", NameOf(DeviceName)}, Nothing)
+            _Address = XmlUtilities.LoadElement_Integer(node, NameOf(Address), 0)
 
             ' The saved spin box values and units are put back, with the designer's 1 for a
             ' missing value, and the address label is refreshed.
-            _Value1 = XmlUtilities.LoadElement_Double(ne, NameOf(Value1), 1)
-            _Value2 = XmlUtilities.LoadElement_Double(ne, NameOf(Value2), 1)
-            _Value3 = XmlUtilities.LoadElement_Double(ne, NameOf(Value3), 1)
-            _Value4 = XmlUtilities.LoadElement_Double(ne, NameOf(Value4), 1)
-            _Unit1 = XmlUtilities.LoadElement_String(ne, NameOf(Unit1), Nothing)
-            _Unit2 = XmlUtilities.LoadElement_String(ne, NameOf(Unit2), Nothing)
-            _Unit3 = XmlUtilities.LoadElement_String(ne, NameOf(Unit3), Nothing)
-            _Unit4 = XmlUtilities.LoadElement_String(ne, NameOf(Unit4), Nothing)
+            _Value1 = XmlUtilities.LoadElement_Double(node, NameOf(Value1), 1)
+            _Value2 = XmlUtilities.LoadElement_Double(node, NameOf(Value2), 1)
+            _Value3 = XmlUtilities.LoadElement_Double(node, NameOf(Value3), 1)
+            _Value4 = XmlUtilities.LoadElement_Double(node, NameOf(Value4), 1)
+            _Unit1 = XmlUtilities.LoadElement_String(node, NameOf(Unit1), Nothing)
+            _Unit2 = XmlUtilities.LoadElement_String(node, NameOf(Unit2), Nothing)
+            _Unit3 = XmlUtilities.LoadElement_String(node, NameOf(Unit3), Nothing)
+            _Unit4 = XmlUtilities.LoadElement_String(node, NameOf(Unit4), Nothing)
             UIdispatcher.Invoke(Sub()
                                     Me.SetValues(1, Address)
                                 End Sub)
