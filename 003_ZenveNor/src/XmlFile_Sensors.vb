@@ -61,7 +61,7 @@ Friend Class XmlFile_Sensors
                 ' CType of Nothing yields Nothing, so failed entries are filtered out by the check
                 ' below.
                 Dim s = CType(GetNodeItem(nodes(i)), IDepthmeter)
-                If s IsNot Nothing Then list.Add(CType(s, ISensor))
+                If s IsNot Nothing Then list.Add(s)
             Next
         End If
 
@@ -69,7 +69,7 @@ Friend Class XmlFile_Sensors
         If nodes IsNot Nothing AndAlso nodes.Count > 0 Then
             For i As Integer = 0 To nodes.Count - 1
                 Dim s = CType(GetNodeItem(nodes(i)), IGasAnalyzer)
-                If s IsNot Nothing Then list.Add(CType(s, ISensor))
+                If s IsNot Nothing Then list.Add(s)
             Next
         End If
 
@@ -77,7 +77,7 @@ Friend Class XmlFile_Sensors
         If nodes IsNot Nothing AndAlso nodes.Count > 0 Then
             For i As Integer = 0 To nodes.Count - 1
                 Dim s = CType(GetNodeItem(nodes(i)), IPositioningDevice)
-                If s IsNot Nothing Then list.Add(CType(s, ISensor))
+                If s IsNot Nothing Then list.Add(s)
             Next
         End If
 
@@ -85,7 +85,7 @@ Friend Class XmlFile_Sensors
         If nodes IsNot Nothing AndAlso nodes.Count > 0 Then
             For i As Integer = 0 To nodes.Count - 1
                 Dim s = CType(GetNodeItem(nodes(i)), IThicknessGauge)
-                If s IsNot Nothing Then list.Add(CType(s, ISensor))
+                If s IsNot Nothing Then list.Add(s)
             Next
         End If
 
@@ -139,8 +139,7 @@ Friend Class XmlFile_Sensors
                 Else
                     ' A sensor without an ID gets a new GUID written back to the item before its
                     ' node is created, so the caller's object carries the stored ID.
-                    Dim guid As Guid = Guid.NewGuid()
-                    item.ID = guid.ToString()
+                    item.ID = Guid.NewGuid().ToString()
                 End If
                 ' Also reached when no entry matched an existing ID. The new element is appended
                 ' at the end of the root.
@@ -182,7 +181,6 @@ Friend Class XmlFile_Sensors
                         Dim sensorid As XmlNode = currentnode.SelectSingleNode(NodeID)
                         If sensorid IsNot Nothing Then
                             Dim id As String = sensorid.InnerText
-                            id = sensorid.InnerText
                             If (item.ID = id) Then
                                 Dim parentnode As XmlNode = currentnode.ParentNode
                                 Dim newnode As XmlElement = CreateNode(xmlDoc, item)
@@ -280,30 +278,30 @@ Friend Class XmlFile_Sensors
 
 
         If (sensortype = SensorTypes.Keller) Then
-            Dim p As New Depthmeter(node)
-            If p.XmlLoadingFailed Then Return Nothing Else Return p
+            Dim dm As New Depthmeter(node)
+            If dm.XmlLoadingFailed Then Return Nothing Else Return dm
         ElseIf sensortype = SensorTypes.SatSystems Or sensortype = SensorTypes.Analox Then
-            Dim a As New GasAnalyzer(node)
-            If a.XmlLoadingFailed Then Return Nothing Else Return a
+            Dim ga As New GasAnalyzer(node)
+            If ga.XmlLoadingFailed Then Return Nothing Else Return ga
         ElseIf sensortype = SensorTypes.NmeaPos Then
-            Dim x As New PositioningDevice(node)
-            If x.XmlLoadingFailed Then Return Nothing Else Return x
+            Dim pd As New PositioningDevice(node)
+            If pd.XmlLoadingFailed Then Return Nothing Else Return pd
         ElseIf sensortype = SensorTypes.Cygnus Then
-            Dim g As New ThicknessGauge(node)
-            If g.XmlLoadingFailed Then Return Nothing Else Return g
+            Dim tg As New ThicknessGauge(node)
+            If tg.XmlLoadingFailed Then Return Nothing Else Return tg
         ElseIf sensortype = SensorTypes.Undefined Then
             Dim addressnode As XmlNode = node.SelectSingleNode("Address")
             Dim address As String = addressnode.InnerText
             ' Simulations need the UI dispatcher, so without one they are skipped.
             If Me.UIdispatcher IsNot Nothing Then
                 If address = "-884" Or address = "-885" Or address = "-886" Then
-                    Dim a As New GasAnalyzerSimulation(Me.UIdispatcher)
-                    a.LoadFromXmlNode(node)
-                    If a.XmlLoadingFailed Then Return Nothing Else Return a
+                    Dim gasim As New GasAnalyzerSimulation(Me.UIdispatcher)
+                    gasim.LoadFromXmlNode(node)
+                    If gasim.XmlLoadingFailed Then Return Nothing Else Return gasim
                 ElseIf address = "-887" Or address = "-888" Or address = "-889" Then
-                    Dim p As New DepthmeterSimulation(Me.UIdispatcher)
-                    p.LoadFromXmlNode(node)
-                    If p.XmlLoadingFailed Then Return Nothing Else Return p
+                    Dim dmsim As New DepthmeterSimulation(Me.UIdispatcher)
+                    dmsim.LoadFromXmlNode(node)
+                    If dmsim.XmlLoadingFailed Then Return Nothing Else Return dmsim
                 End If
             End If
         End If
@@ -388,11 +386,9 @@ Friend Class XmlFile_Sensors
     Private Function IsValidPath(path As String) As Boolean
 
         If String.IsNullOrWhiteSpace(path) Then Return False
-        Dim isBasePathValid As Boolean = IO.Path.IsPathRooted(path)
-        If Not isBasePathValid Then Return False
+        If Not IO.Path.IsPathRooted(path) Then Return False
         ' The path must already be in its full, resolved form
-        Dim resolvedPath As String = IO.Path.GetFullPath(path)
-        If resolvedPath <> path Then Return False
+        If IO.Path.GetFullPath(path) <> path Then Return False
         Return True
 
     End Function
