@@ -53,8 +53,7 @@ Friend Class XmlUtilities
     Private Shared Function GetNode(ByRef parentnode As XmlElement, childnodename As String) As XmlNode
 
         If parentnode Is Nothing OrElse String.IsNullOrWhiteSpace(childnodename) Then Return Nothing
-        Dim node As XmlNode = parentnode.SelectSingleNode(childnodename)
-        Return node
+        Return parentnode.SelectSingleNode(childnodename)
 
     End Function
 
@@ -93,8 +92,7 @@ Friend Class XmlUtilities
         Dim node As XmlNode = GetNode(parentnode, childnodename)
         If (node IsNot Nothing) Then
             Dim b As Boolean
-            Dim isOk As Boolean = Boolean.TryParse(node.InnerText, b)
-            If (isOk) Then Return b
+            If Boolean.TryParse(node.InnerText, b) Then Return b
         End If
         Return defaultvalue
 
@@ -110,8 +108,7 @@ Friend Class XmlUtilities
                 Dim node As XmlNode = GetNode(parentnode, n)
                 If (node IsNot Nothing) Then
                     Dim b As Boolean
-                    Dim isOk As Boolean = Boolean.TryParse(node.InnerText, b)
-                    If (isOk) Then Return b
+                    If Boolean.TryParse(node.InnerText, b) Then Return b
                 End If
             Next
         End If
@@ -127,8 +124,7 @@ Friend Class XmlUtilities
         Dim node As XmlNode = GetNode(parentnode, childnodename)
         If (node IsNot Nothing) Then
             Dim d As Double
-            Dim isOk As Boolean = Double.TryParse(node.InnerText, d)
-            If (isOk) Then Return d
+            If Double.TryParse(node.InnerText, d) Then Return d
         End If
         Return defaultvalue
 
@@ -142,8 +138,7 @@ Friend Class XmlUtilities
                 Dim node As XmlNode = GetNode(parentnode, n)
                 If (node IsNot Nothing) Then
                     Dim d As Double
-                    Dim isOk As Boolean = Double.TryParse(node.InnerText, d)
-                    If (isOk) Then Return d
+                    If Double.TryParse(node.InnerText, d) Then Return d
                 End If
             Next
         End If
@@ -159,8 +154,7 @@ Friend Class XmlUtilities
         Dim node As XmlNode = GetNode(parentnode, childnodename)
         If (node IsNot Nothing) Then
             Dim i As Integer
-            Dim isOk As Boolean = Integer.TryParse(node.InnerText, i)
-            If (isOk) Then Return i
+            If Integer.TryParse(node.InnerText, i) Then Return i
         End If
         Return defaultvalue
 
@@ -184,16 +178,14 @@ Friend Class XmlUtilities
                     Integer.TryParse(parts(4), Hour)
                     Integer.TryParse(parts(5), Minute)
                     Integer.TryParse(parts(6), Second)
-                    Dim d As New Date(Year, Month, Day, Hour, Minute, Second)
-                    Return d
+                    Return New Date(Year, Month, Day, Hour, Minute, Second)
                 Catch ex As Exception
                     Return defaultvalue
                 End Try
             Else
                 ' Text without the ADS prefix is read with the culture-sensitive Date.TryParse.
                 Dim d As Date
-                Dim isOk As Boolean = Date.TryParse(node.InnerText, d)
-                If (isOk) Then Return d
+                If Date.TryParse(node.InnerText, d) Then Return d
             End If
         End If
         Return defaultvalue
@@ -221,15 +213,13 @@ Friend Class XmlUtilities
                             Integer.TryParse(parts(4), Hour)
                             Integer.TryParse(parts(5), Minute)
                             Integer.TryParse(parts(6), Second)
-                            Dim d As New Date(Year, Month, Day, Hour, Minute, Second)
-                            Return d
+                            Return New Date(Year, Month, Day, Hour, Minute, Second)
                         Catch ex As Exception
                             Continue For
                         End Try
                     Else
                         Dim d As Date
-                        Dim isOk As Boolean = Date.TryParse(node.InnerText, d)
-                        If (isOk) Then Return d
+                        If Date.TryParse(node.InnerText, d) Then Return d
                     End If
                 End If
             Next
