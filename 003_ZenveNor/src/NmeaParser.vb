@@ -148,13 +148,12 @@ Public Class NmeaParser
 
         ' Tiles per side at this zoom; Zoom must stay between 0 and 30 for the Integer shift to
         ' give a positive count.
-        Dim Offset = 1 << Zoom
-        ' Holds the degrees-to-radians factor despite its name.
-        Dim PI = 0.017453292519943295
-        Dim X = (Longitude + 180) / 360 * Offset
+        Dim TilesPerSide = 1 << Zoom
+        Dim DegToRad = 0.017453292519943295
+        Dim X = (Longitude + 180) / 360 * TilesPerSide
         ' Web Mercator: latitude 0 at zoom 1 gives Y = (1 - ln(1) / π) / 2 * 2 = 1, and longitude
         ' 0 gives X = 1, so tile (1, 1) with W = H = 0.
-        Dim Y = (1 - Math.Log(Math.Tan(PI * Latitude) + 1 / Math.Cos(PI * Latitude)) / Math.PI) / 2 * Offset
+        Dim Y = (1 - Math.Log(Math.Tan(DegToRad * Latitude) + 1 / Math.Cos(DegToRad * Latitude)) / Math.PI) / 2 * TilesPerSide
         Return New NmeaParser.Tile With {
         .X = Math.Floor(X),
         .Y = Math.Floor(Y),
