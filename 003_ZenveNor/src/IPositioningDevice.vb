@@ -1,5 +1,3 @@
-Imports NmeaParser
-
 ''' <summary>
 ''' Exposes the latest NmeaParser objects. FixedData is Nothing until a fix is set, so callers must
 ''' check it before reading from it.
