@@ -150,27 +150,27 @@ Public Class SerialHub
             ' The frame is the message, then the checksum as four hexadecimal digits, then CR.
             Write(msg & crc(0).ToString("X2") & crc(1).ToString("X2") & ChrW(13))
         End SyncLock
-        Dim cr(0) As Byte
+        Dim reply(0) As Byte
         Dim start As Date = Date.Now
         ' Stops at CR or after 150 ms, but each ReadByte can still block for the port's read
         ' timeout.
         While Date.Now.Subtract(start).TotalMilliseconds < 150
-            cr(cr.Length - 1) = CByte(ReadByte())
-            If cr(cr.Length - 1) <> 13 Then
-                ReDim Preserve cr(cr.Length)
+            reply(reply.Length - 1) = CByte(ReadByte())
+            If reply(reply.Length - 1) <> 13 Then
+                ReDim Preserve reply(reply.Length)
             Else
                 Exit While
             End If
         End While
         ' The checksum covers everything before the four hex digits and the CR.
-        crc = Crc16(cr, 0, cr.Length - 5, 0)
-        Dim _appendedCrcOffset As Integer = cr.Length - 5
-        If crc(0).ToString("X2") <> ChrW(cr(_appendedCrcOffset)) & ChrW(cr(_appendedCrcOffset + 1)) Then Throw New ValidationException()
-        If crc(1).ToString("X2") <> ChrW(cr(_appendedCrcOffset + 2)) & ChrW(cr(_appendedCrcOffset + 3)) Then Throw New ValidationException()
+        crc = Crc16(reply, 0, reply.Length - 5, 0)
+        Dim crcOffset As Integer = reply.Length - 5
+        If crc(0).ToString("X2") <> ChrW(reply(crcOffset)) & ChrW(reply(crcOffset + 1)) Then Throw New ValidationException()
+        If crc(1).ToString("X2") <> ChrW(reply(crcOffset + 2)) & ChrW(reply(crcOffset + 3)) Then Throw New ValidationException()
         ' Only replies starting with "!" carry data, and the payload starts after a seven-byte
         ' header. Any other reply gives Nothing, which ListSensors treats as no sensor.
-        If cr(0) = AscW("!"c) Then
-            Return Encoding.GetString(cr.Skip(7).Take(_appendedCrcOffset - 4).ToArray())
+        If reply(0) = AscW("!"c) Then
+            Return Encoding.GetString(reply.Skip(7).Take(crcOffset - 4).ToArray())
         Else
             Return Nothing
         End If
