@@ -1,4 +1,3 @@
-Imports System.ComponentModel
 Imports System.Text
 
 Public Class SerialHub
@@ -199,7 +198,7 @@ Public Class SerialHub
             }
             Try
                 Dim serialNumber As Byte() = Me.Keller_InitializeSlave(modbusAddress)
-                If (CInt(HubType) And 2) = 0 Then _HubType += SerialHubType.KellerDepthmeter
+                If (CInt(HubType) And SerialHubType.KellerDepthmeter) = 0 Then _HubType += SerialHubType.KellerDepthmeter
                 ' Contains compares Slave by field values, so a repeat scan adds no duplicate.
                 If Not _Slaves.Contains(_slave) Then _Slaves.Add(_slave)
             Catch ex As Exception
@@ -214,7 +213,7 @@ Public Class SerialHub
             }
             Try
                 If SatSystems_GetModel(serialAddress) IsNot Nothing Then
-                    If (CInt(HubType) And 4) = 0 Then _HubType += SerialHubType.SatSystemsGasSensor
+                    If (CInt(HubType) And SerialHubType.SatSystemsGasSensor) = 0 Then _HubType += SerialHubType.SatSystemsGasSensor
                     If Not _Slaves.Contains(_slave) Then _Slaves.Add(_slave)
                 Else
                     If _Slaves.Contains(_slave) Then _Slaves.Remove(_slave)
@@ -226,7 +225,7 @@ Public Class SerialHub
         ' The Analox sensor is tried only when no addressed sensor answered.
         If Slaves.Count = 0 Then
             If Analox_GetReadings().IsEmpty = False Then
-                If (CInt(HubType) And 1) = 0 Then _HubType = SerialHubType.AnaloxGasSensor
+                If (CInt(HubType) And SerialHubType.AnaloxGasSensor) = 0 Then _HubType = SerialHubType.AnaloxGasSensor
             End If
         End If
         If IsOpen Then Close()
