@@ -673,12 +673,10 @@ Public Class XmlUtilities
                     Integer.TryParse(datetimestring(5), minute)
                     Dim second As Integer
                     Integer.TryParse(datetimestring(6), second)
-                    Dim date2 As Date
                     ' Out-of-range parts, such as month 13 or day 31 in a 30-day month, throw
                     ' ArgumentOutOfRangeException and end in the Catch. The result has
                     ' DateTimeKind.Unspecified and no milliseconds.
-                    date2 = New Date(year, month, day, hour, minute, second)
-                    Return date2
+                    Return New Date(year, month, day, hour, minute, second)
                 Catch ex As Exception
                     Return defaultvalue
                 End Try
@@ -726,9 +724,7 @@ Public Class XmlUtilities
                             Integer.TryParse(datetimestring(5), minute)
                             Dim second As Integer
                             Integer.TryParse(datetimestring(6), second)
-                            Dim date2 As Date
-                            date2 = New Date(year, month, day, hour, minute, second)
-                            Return date2
+                            Return New Date(year, month, day, hour, minute, second)
                         Catch ex As Exception
                             ' An unreadable prefixed value falls through to the next name, as an
                             ' unreadable value without the prefix does.
