@@ -824,12 +824,12 @@ Public Class XmlUtilities
             If strvalue.Contains(".") Then
                 Dim charpos As Integer
                 charpos = strvalue.LastIndexOf(".")
-                Dim string1 As String
-                string1 = ""
+                Dim integerpart As String
+                integerpart = ""
                 ' When the last period sits at index 0, as in ".5", there is nothing before it and
                 ' the text stays ".5".
-                If charpos > 0 Then string1 = strvalue.Substring(0, charpos)
-                strvalue = string1.Replace(".", "") & strvalue.Substring(charpos)
+                If charpos > 0 Then integerpart = strvalue.Substring(0, charpos)
+                strvalue = integerpart.Replace(".", "") & strvalue.Substring(charpos)
             End If
         End If
     End Sub
