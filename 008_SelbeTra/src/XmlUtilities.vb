@@ -673,12 +673,10 @@ Public Class XmlUtilities
                     Integer.TryParse(datetimestring(5), minute)
                     Dim second As Integer
                     Integer.TryParse(datetimestring(6), second)
-                    Dim date2 As Date
                     ' Out-of-range parts, such as month 13 or day 31 in a 30-day month, throw
                     ' ArgumentOutOfRangeException and end in the Catch. The result has
                     ' DateTimeKind.Unspecified and no milliseconds.
-                    date2 = New Date(year, month, day, hour, minute, second)
-                    Return date2
+                    Return New Date(year, month, day, hour, minute, second)
                 Catch ex As Exception
                     Return defaultvalue
                 End Try
@@ -726,9 +724,7 @@ Public Class XmlUtilities
                             Integer.TryParse(datetimestring(5), minute)
                             Dim second As Integer
                             Integer.TryParse(datetimestring(6), second)
-                            Dim date2 As Date
-                            date2 = New Date(year, month, day, hour, minute, second)
-                            Return date2
+                            Return New Date(year, month, day, hour, minute, second)
                         Catch ex As Exception
                             ' An unreadable prefixed value falls through to the next name, as an
                             ' unreadable value without the prefix does.
@@ -828,12 +824,12 @@ Public Class XmlUtilities
             If strvalue.Contains(".") Then
                 Dim charpos As Integer
                 charpos = strvalue.LastIndexOf(".")
-                Dim string1 As String
-                string1 = ""
+                Dim integerpart As String
+                integerpart = ""
                 ' When the last period sits at index 0, as in ".5", there is nothing before it and
                 ' the text stays ".5".
-                If charpos > 0 Then string1 = strvalue.Substring(0, charpos)
-                strvalue = string1.Replace(".", "") & strvalue.Substring(charpos)
+                If charpos > 0 Then integerpart = strvalue.Substring(0, charpos)
+                strvalue = integerpart.Replace(".", "") & strvalue.Substring(charpos)
             End If
         End If
     End Sub
