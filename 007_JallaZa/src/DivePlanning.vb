@@ -4,7 +4,7 @@ Imports System.Xml
 ''' Both constructors end the same way. They apply the current table once, then subscribe to
 ''' TableChanged.
 ''' </summary>
-Partial Public Class DivePlanning
+Public Class DivePlanning
     Inherits Planning
     Implements SelbeTra.IXmlObject
 
