@@ -10,18 +10,18 @@ Public Class Dive
     Implements IXmlObject
 	
 	''' <summary>
-	''' The template must be a Planning, because DirectCast is used. The editor inputs are applied
-	''' before DivePlanning is built from the same repetitive and risk data.
+	''' The editor inputs are applied before DivePlanning is built from the same repetitive and risk
+	''' data.
 	''' </summary>
 	Sub New(riskfactors As DiverRiskFactorData, lastdive As RepetitiveDiveData, template As PlanningTemplate)
 		MyBase.New()
-		Me._oxygenlevel = DirectCast(template, Planning).OxygenLevel
+		Me._oxygenlevel = template.OxygenLevel
 		Me.RepetitiveData = lastdive
 		Me.DiverRiskFactors = riskfactors
 		MyBase._ScheduleEditor = New ScheduleEditor(Me)
 		MyBase._decotablemanager = New DecoTableManager(template.DecoTableManager.Family, template.DecoTableManager.UnitIfUnspecified, template.DecoTableManager.SelectedTable)
 		MyBase.FirstLevel.Compute_EAD_PPO2()
-		Me.ScheduleEditor.ApplyNewInputs(DirectCast(template, Planning).ScheduleEditor, Me.RepetitiveData, Me.DiveStartedTime, Me.DiverRiskFactors)
+		Me.ScheduleEditor.ApplyNewInputs(template.ScheduleEditor, Me.RepetitiveData, Me.DiveStartedTime, Me.DiverRiskFactors)
 		Me._Planning = New DivePlanning(Me, template, Me.RepetitiveData, Me.DiveStartedTime, Me.DiverRiskFactors)
 		Me._SelectedDecoSchedule = New DecoSchedule
 		Me.UpdateProfileOutputs_FromTable()
@@ -99,7 +99,7 @@ Public Class Dive
                 Me._divestartedtime = value
                 Me.ScheduleEditor.ModRepetitive.ApplyNewInputs(Nothing, Nothing, value)
                 If Me.Planning IsNot Nothing Then
-                    DirectCast(Me.Planning, Planning).ScheduleEditor.ModRepetitive.ApplyNewInputs(Nothing, Nothing, value)
+                    Me.Planning.ScheduleEditor.ModRepetitive.ApplyNewInputs(Nothing, Nothing, value)
                 End If
                 Me.UpdateProfileOutputs_BTandDT
                 Me.ScheduleEditor.UpdateOutputs_L0_FromTable
@@ -260,7 +260,7 @@ Public Class Dive
 	''' </summary>
 	Sub ApplyNewPlanningTemplate(template As PlanningTemplate)
 		If template IsNot Nothing Then
-			Me._oxygenlevel = CType(template, Planning).OxygenLevel
+			Me._oxygenlevel = template.OxygenLevel
 			MyBase.FirstLevel.Compute_EAD_PPO2
 			MyBase.NotifyPropertyChanged("OxygenLevel")
 			If Me.Planning IsNot Nothing Then
@@ -269,7 +269,7 @@ Public Class Dive
 				Me._Planning = New DivePlanning(Me, template, Me.RepetitiveData, Me.DiveStartedTime, Me.DiverRiskFactors)
 			End If
 			MyBase.NotifyPropertyChanged("Planning")
-			Me.ScheduleEditor.ApplyNewInputs(DirectCast(template, Planning).ScheduleEditor, Me.RepetitiveData, Me.DiveStartedTime, Me.DiverRiskFactors)
+			Me.ScheduleEditor.ApplyNewInputs(template.ScheduleEditor, Me.RepetitiveData, Me.DiveStartedTime, Me.DiverRiskFactors)
 			MyBase.DecoTableManager.LoadInputs(template.DecoTableManager)
 		End If
 	End Sub
@@ -413,10 +413,10 @@ Public Class Dive
             ' gives 25 min, even if the bottom time is 40.
             If Me.MultiLevelDive Then
                 Dim span3 As TimeSpan
-                If CType(Me.MultiLevelDive_Targets.First, MultiLevel).Reached = Date.MinValue Then
+                If Me.MultiLevelDive_Targets.First.Reached = Date.MinValue Then
                     span3 = Now.Subtract(Me.DiveStartedTime)
                 Else
-                    span3 = CType(Me.MultiLevelDive_Targets.First, MultiLevel).Reached.Subtract(Me.DiveStartedTime)
+                    span3 = Me.MultiLevelDive_Targets.First.Reached.Subtract(Me.DiveStartedTime)
                 End If
                 divetimeds = span3.TotalMinutes
             Else
@@ -512,7 +512,7 @@ Public Class Dive
                 End If
                 Dim prevdepth As Double
                 If Me.MultiLevelDive Then
-                    prevdepth = CType(Me.MultiLevelDive_Targets.Last, MultiLevel).Depth
+                    prevdepth = Me.MultiLevelDive_Targets.Last.Depth
                 Else
                     prevdepth = MyBase.FirstLevel.Depth
                 End If
@@ -606,7 +606,7 @@ Public Class Dive
                     Next
                     ' If the schedule does not end at the surface, a final ascent from the last
                     ' depth is drawn at the matching speed.
-                    If CType(Me.Series_Selected.Points.Last, AxPoint).Y <> 0.0 Then
+                    If Me.Series_Selected.Points.Last.Y <> 0.0 Then
                         If white = 1 And Me.SelectedDecoSchedule.SurfaceDecompression Then
                             c = Core.clrB1
                             timeptr = tmp.AddMinutes((prevdepth / CDbl(airaspeed)))
@@ -642,7 +642,7 @@ Public Class Dive
         Dim travel As Double
         If Me.MultiLevelDive Then
             safetystoptime = Me.DecoTableManager.FamilyDetail.SafetyStopTime2
-            travel = ((CType(Me.MultiLevelDive_Targets.Last, MultiLevel).Depth - Me.DecoTableManager.FamilyDetail.SafetyStopDepth) / Me.DecoTableManager.FamilyDetail.WaterAscentSpeed)
+            travel = ((Me.MultiLevelDive_Targets.Last.Depth - Me.DecoTableManager.FamilyDetail.SafetyStopDepth) / Me.DecoTableManager.FamilyDetail.WaterAscentSpeed)
         Else
             safetystoptime = Me.DecoTableManager.FamilyDetail.SafetyStopTime1
             travel = ((MyBase.FirstLevel.Depth - Me.DecoTableManager.FamilyDetail.SafetyStopDepth) / Me.DecoTableManager.FamilyDetail.WaterAscentSpeed)
