@@ -147,13 +147,13 @@ Public Class Dive
 	
     Public ReadOnly Property DiveIsCompleted As Boolean
         Get
-            Dim flag As Boolean
+            Dim completed As Boolean
             If (Me.DiveStatus = JallaZa.DiveStatus.Completed Or Me.DiveStatus = JallaZa.DiveStatus.Archived) Then
-                flag = True
+                completed = True
             Else
-                flag = False
+                completed = False
             End If
-            Return flag
+            Return completed
         End Get
     End Property
 	
@@ -201,15 +201,15 @@ Public Class Dive
 	
     Public Overrides Property MultiLevelDive As Boolean
 		Get
-			Dim flag As Boolean
+			Dim multilevel As Boolean
 			
 			' True only when the table allows multilevel and at least one extra level exists.
 			If (Me.DecoTableManager.MultiLevelAllowed AndAlso Me.MultiLevelDive_Targets.Count > 0) Then
-				flag = True
+				multilevel = True
 			Else
-				flag = False
+				multilevel = False
 			End If
-			Return flag
+			Return multilevel
 		End Get
 		Set(value As Boolean)
 		End Set
@@ -328,14 +328,14 @@ Public Class Dive
     ''' </summary>
     Sub TimerTick(waterdeltaP As Double)
         If (Not Me.DiveIsCompleted) Then
-            Dim flag As Boolean = Me.UpdateProfileOutputs_MaxDepth(waterdeltaP)
-            Dim flag2 As Boolean = Me.UpdateProfileOutputs_BTandDT
-            Dim flag3 As Boolean = Me.UpdateProfileOutputs_MultilevelTime
-            If flag Then
+            Dim depthchanged As Boolean = Me.UpdateProfileOutputs_MaxDepth(waterdeltaP)
+            Dim bottomtimechanged As Boolean = Me.UpdateProfileOutputs_BTandDT
+            Dim leveltimechanged As Boolean = Me.UpdateProfileOutputs_MultilevelTime
+            If depthchanged Then
                 Me.ScheduleEditor.ComputeOutputs_L1_FromFirstLevelDepth(False)
-            ElseIf flag2 Then
+            ElseIf bottomtimechanged Then
                 Me.ScheduleEditor.ComputeOutputs_L2_FromFirstLevelBottomTime(False)
-            ElseIf flag3 Then
+            ElseIf leveltimechanged Then
                 Me.ScheduleEditor.ComputeOutputs_L3_FromMultilevelData(0, False)
             Else
                 Me.FirstLevel.UpdateTimeData(Me.ScheduleEditor.MultiLevelDive_FirstValidLevel, Me.ScheduleEditor.CustomAscentSpeedValue)
@@ -359,7 +359,7 @@ Public Class Dive
     ''' to 0.1, changes, so small pressure increases do not trigger a full recompute.
     ''' </summary>
     Private Function UpdateProfileOutputs_MaxDepth(waterdeltaP As Double) As Boolean
-        Dim flag As Boolean
+        Dim depthchanged As Boolean
         If (Me.DiveIsStarted And Me.DiveStatus <> JallaZa.DiveStatus.SurfaceDecompression) AndAlso (Double.IsNaN(Me.MaxWaterDeltaP) OrElse waterdeltaP > Me.MaxWaterDeltaP) Then
             Me._MaxWaterDeltaP = waterdeltaP
             MyBase.NotifyPropertyChanged("MaxWaterDeltaP")
@@ -372,10 +372,10 @@ Public Class Dive
             If MyBase.FirstLevel.Depth <> depth Then
                 MyBase.FirstLevel.SetDepth(depth)
                 MyBase.FirstLevel.Compute_EAD_PPO2
-                flag = True
+                depthchanged = True
             End If
         End If
-        Return flag
+        Return depthchanged
     End Function
 	
     ''' <summary>
@@ -384,8 +384,8 @@ Public Class Dive
     ''' when FirstLevel.Time changed.
     ''' </summary>
     Private Function UpdateProfileOutputs_BTandDT() As Boolean
-        Dim flag As Boolean
-        Dim divetimeds As Double = Double.NaN
+        Dim timechanged As Boolean
+        Dim firstleveltime As Double = Double.NaN
         If Me._diveStatus > JallaZa.DiveStatus.ReadyToDive AndAlso Me.DiveStartedTime <> Date.MinValue AndAlso Me.DiveStartedTime.Year >= 2020 Then
 			Dim span As TimeSpan
 			' Dive time keeps running until SurfaceDecompression, then freezes at the surface
@@ -398,29 +398,29 @@ Public Class Dive
                 span = Me.SurfaceReachedTime.Subtract(Me.DiveStartedTime)
             End If
             Me._DiveTime = span.TotalMinutes
-            Dim span2 As TimeSpan
+            Dim bottomspan As TimeSpan
             ' Bottom time works the same way, freezing once Ascent begins.
             If Me.DiveStatus < JallaZa.DiveStatus.Ascent Then
-                span2 = Now.Subtract(Me.DiveStartedTime)
+                bottomspan = Now.Subtract(Me.DiveStartedTime)
             ElseIf Me.AscentStartedTime = Date.MinValue OrElse Me.AscentStartedTime < Me.DiveStartedTime Then
-                span2 = New TimeSpan
+                bottomspan = New TimeSpan
             Else
-                span2 = Me.AscentStartedTime.Subtract(Me.DiveStartedTime)
+                bottomspan = Me.AscentStartedTime.Subtract(Me.DiveStartedTime)
             End If
-            Me._TotalBottomTime = span2.TotalMinutes
+            Me._TotalBottomTime = bottomspan.TotalMinutes
             ' On a multilevel dive the first level lasts only until the first extra level is
             ' reached. For example, a start at 10:00 and a first extra level reached at 10:25
             ' gives 25 min, even if the bottom time is 40.
             If Me.MultiLevelDive Then
-                Dim span3 As TimeSpan
+                Dim firstlevelspan As TimeSpan
                 If Me.MultiLevelDive_Targets.First.Reached = Date.MinValue Then
-                    span3 = Now.Subtract(Me.DiveStartedTime)
+                    firstlevelspan = Now.Subtract(Me.DiveStartedTime)
                 Else
-                    span3 = Me.MultiLevelDive_Targets.First.Reached.Subtract(Me.DiveStartedTime)
+                    firstlevelspan = Me.MultiLevelDive_Targets.First.Reached.Subtract(Me.DiveStartedTime)
                 End If
-                divetimeds = span3.TotalMinutes
+                firstleveltime = firstlevelspan.TotalMinutes
             Else
-                divetimeds = Me._TotalBottomTime
+                firstleveltime = Me._TotalBottomTime
             End If
         Else
             Me._DiveTime = Double.NaN
@@ -428,16 +428,16 @@ Public Class Dive
         End If
         ' Before the dive starts the outputs are NaN, but the first level gets 0 so the schedule
         ' editor never sees NaN.
-        If Double.IsNaN(divetimeds) Then
-            divetimeds = 0.0
+        If Double.IsNaN(firstleveltime) Then
+            firstleveltime = 0.0
         End If
-        If MyBase.FirstLevel.Time <> divetimeds Then
-            MyBase.FirstLevel.SetTime(divetimeds)
-            flag = True
+        If MyBase.FirstLevel.Time <> firstleveltime Then
+            MyBase.FirstLevel.SetTime(firstleveltime)
+            timechanged = True
         End If
         MyBase.NotifyPropertyChanged("DiveTime")
         MyBase.NotifyPropertyChanged("TotalBottomTime")
-        Return flag
+        Return timechanged
     End Function
 	
     ''' <summary>
@@ -445,11 +445,11 @@ Public Class Dive
     ''' levels are reset to 0 without counting as a change.
     ''' </summary>
     Private Function UpdateProfileOutputs_MultilevelTime() As Boolean
-        Dim flag As Boolean
+        Dim changed As Boolean
         If (Not Me.MultiLevelDive) Then
-            flag = False
+            changed = False
         Else
-            Dim flag2 As Boolean = False
+            Dim levelchanged As Boolean = False
             For Each item As MultiLevel In Me.MultiLevelDive_Targets
                 If item.Reached = Date.MinValue Then
                     item.SetTime(0.0)
@@ -460,16 +460,16 @@ Public Class Dive
                     Else
                         span = item.Left.Subtract(item.Reached)
                     End If
-                    Dim divetimeds As Double = span.TotalMinutes
-                    If item.Time <> divetimeds Then
-                        item.SetTime(divetimeds)
-                        flag2 = True
+                    Dim leveltime As Double = span.TotalMinutes
+                    If item.Time <> leveltime Then
+                        item.SetTime(leveltime)
+                        levelchanged = True
                     End If
                 End If
             Next
-            flag = flag2
+            changed = levelchanged
         End If
-        Return flag
+        Return changed
     End Function
 	
     ''' <summary>
@@ -517,7 +517,7 @@ Public Class Dive
                     prevdepth = MyBase.FirstLevel.Depth
                 End If
                 Me.Series_Selected.AddPoint(timeptr.ToOADate, -prevdepth, Core.clrC1)
-                Dim tmp As Date = timeptr
+                Dim stepstart As Date = timeptr
                 If Me.SelectedDecoSchedule.Steps.Count > 0 Then
                     Dim depth As Double
                     Dim duration As Double
@@ -544,33 +544,33 @@ Public Class Dive
                                 c = Core.clrA2
                                 white = 1
                             End If
-                            timeptr = tmp.AddMinutes(duration)
+                            timeptr = stepstart.AddMinutes(duration)
                             Me.Series_Selected.AddPoint(timeptr.ToOADate, -depth, c)
                             prevdepth = depth
-                            tmp = timeptr
+                            stepstart = timeptr
                         ElseIf decostep.Name.ToLower.Contains("move") Then
                             depth = decostep.Depth
                             duration = decostep.TotalTime
                             ' A move as the last step adds no points.
                             If i < Me.SelectedDecoSchedule.Steps.Count - 1 Then
                                 Dim nextstep As DecoStep = Me.SelectedDecoSchedule.Steps.Item(i + 1)
-                                Dim downtime As Double
+                                Dim ascenttime As Double
                                 If depth = 0.0 Then
-                                    downtime = (Math.Abs(prevdepth - depth) / CDbl(wateraspeed))
+                                    ascenttime = (Math.Abs(prevdepth - depth) / CDbl(wateraspeed))
                                 Else
-                                    downtime = depth / CDbl(wateraspeed)
+                                    ascenttime = depth / CDbl(wateraspeed)
                                 End If
-                                Dim uptime As Double = (nextstep.Depth / CDbl(airaspeed))
-                                Dim emptyardtime As Double = (duration - downtime) - uptime
+                                Dim recompressiontime As Double = (nextstep.Depth / CDbl(airaspeed))
+                                Dim surfacetime As Double = (duration - ascenttime) - recompressiontime
                                 white = 1
-                                timeptr = tmp.AddMinutes(downtime)
+                                timeptr = stepstart.AddMinutes(ascenttime)
                                 Me.Series_Selected.AddPoint(timeptr.ToOADate, 0.0, Core.clrC1)
-                                timeptr = tmp.AddMinutes(downtime + emptyardtime)
+                                timeptr = stepstart.AddMinutes(ascenttime + surfacetime)
                                 Me.Series_Selected.AddPoint(timeptr.ToOADate, 0.0, Core.clrC1)
-                                timeptr = tmp.AddMinutes((downtime + emptyardtime) + uptime)
+                                timeptr = stepstart.AddMinutes((ascenttime + surfacetime) + recompressiontime)
                                 Me.Series_Selected.AddPoint(timeptr.ToOADate, -nextstep.Depth, Core.clrC1)
                                 prevdepth = nextstep.Depth
-                                tmp = timeptr
+                                stepstart = timeptr
                             End If
                         Else
                             depth = decostep.Depth
@@ -589,19 +589,19 @@ Public Class Dive
                                 white = 1
                             End If
                             ' The step's duration is measured from the previous point and includes
-                            ' the transit, so the hold ends at tmp + duration.
+                            ' the transit, so the hold ends at stepstart + duration.
                             If depth <> prevdepth Then
                                 If decostep.SurfaceDecompression Then
-                                    timeptr = tmp.AddMinutes((Math.Abs(prevdepth - depth) / CDbl(airaspeed)))
+                                    timeptr = stepstart.AddMinutes((Math.Abs(prevdepth - depth) / CDbl(airaspeed)))
                                 Else
-                                    timeptr = tmp.AddMinutes((Math.Abs(prevdepth - depth) / CDbl(wateraspeed)))
+                                    timeptr = stepstart.AddMinutes((Math.Abs(prevdepth - depth) / CDbl(wateraspeed)))
                                 End If
                                 Me.Series_Selected.AddPoint(timeptr.ToOADate, -depth, c)
                             End If
-                            timeptr = tmp.AddMinutes(duration)
+                            timeptr = stepstart.AddMinutes(duration)
                             Me.Series_Selected.AddPoint(timeptr.ToOADate, -depth, c)
                             prevdepth = depth
-                            tmp = timeptr
+                            stepstart = timeptr
                         End If
                     Next
                     ' If the schedule does not end at the surface, a final ascent from the last
@@ -609,16 +609,16 @@ Public Class Dive
                     If Me.Series_Selected.Points.Last.Y <> 0.0 Then
                         If white = 1 And Me.SelectedDecoSchedule.SurfaceDecompression Then
                             c = Core.clrB1
-                            timeptr = tmp.AddMinutes((prevdepth / CDbl(airaspeed)))
+                            timeptr = stepstart.AddMinutes((prevdepth / CDbl(airaspeed)))
                         ElseIf white = 1 And Not Me.SelectedDecoSchedule.SurfaceDecompression Then
                             c = Core.clrA1
-                            timeptr = tmp.AddMinutes((prevdepth / CDbl(wateraspeed)))
+                            timeptr = stepstart.AddMinutes((prevdepth / CDbl(wateraspeed)))
                         ElseIf white = 0 And Me.SelectedDecoSchedule.SurfaceDecompression Then
                             c = Core.clrB2
-                            timeptr = tmp.AddMinutes((prevdepth / CDbl(airaspeed)))
+                            timeptr = stepstart.AddMinutes((prevdepth / CDbl(airaspeed)))
                         Else
                             c = Core.clrA2
-                            timeptr = tmp.AddMinutes((prevdepth / CDbl(wateraspeed)))
+                            timeptr = stepstart.AddMinutes((prevdepth / CDbl(wateraspeed)))
                         End If
                         Me.Series_Selected.AddPoint(timeptr.ToOADate, 0.0, c)
                     End If
@@ -657,8 +657,8 @@ Public Class Dive
         ' With a stop depth of 0 there is no surface move, and the "safety stop" is held at the
         ' surface.
         If Me.DecoTableManager.FamilyDetail.SafetyStopDepth > 0.0 Then
-            Dim durationds As Double = (Me.DecoTableManager.FamilyDetail.SafetyStopDepth / Me.DecoTableManager.FamilyDetail.WaterAscentSpeed)
-            Dim surfacestep As New DecoStep("Move To Surface", 0.0, durationds, "", False)
+            Dim ascentduration As Double = (Me.DecoTableManager.FamilyDetail.SafetyStopDepth / Me.DecoTableManager.FamilyDetail.WaterAscentSpeed)
+            Dim surfacestep As New DecoStep("Move To Surface", 0.0, ascentduration, "", False)
             schedule.Steps.Add(surfacestep)
         End If
         Return schedule
@@ -762,31 +762,31 @@ Public Class Dive
             Me._ascentstartedtime = XmlUtilities.LoadElement_Date(node, "AscentStartedTime", Date.MinValue)
             Me._surfacereachedtime = XmlUtilities.LoadElement_Date(node, "SurfaceReachedTime", Date.MinValue)
             Me._MaxWaterDeltaP = XmlUtilities.LoadElement_Double(node, "MaxWaterDeltaP", Double.NaN)
-            Dim xmlnode2 As XmlNode = node.SelectSingleNode("Planning")
-            If xmlnode2 IsNot Nothing Then
-                Me._Planning = New DivePlanning(Me, xmlnode2)
+            Dim planningnode As XmlNode = node.SelectSingleNode("Planning")
+            If planningnode IsNot Nothing Then
+                Me._Planning = New DivePlanning(Me, planningnode)
             End If
             Me._SelectedDecoSchedule = New DecoSchedule
-            Dim flag As Boolean = False
+            Dim scheduleloaded As Boolean = False
             xmlnode = node.SelectSingleNode("SelectedDecoSchedule")
             If xmlnode IsNot Nothing Then
                 Me._SelectedDecoSchedule = New DecoSchedule(xmlnode)
                 If Me.SelectedDecoSchedule.XmlLoadingFailed = False Then
-                    flag = True
+                    scheduleloaded = True
                 End If
             End If
             ' A missing or unreadable schedule is replaced with an empty one, so
             ' SelectedDecoSchedule is never Nothing after loading.
-            If flag = False Then
+            If scheduleloaded = False Then
                 Me._SelectedDecoSchedule = New DecoSchedule
             End If
             xmlnode = node.SelectSingleNode("DiveStatus")
             If xmlnode IsNot Nothing Then
-                Dim tmp As DiveStatus
+                Dim status As DiveStatus
                 ' An unparseable status flags failure but the load continues; a missing status
                 ' keeps the default.
-                If [Enum].TryParse(Of DiveStatus)(xmlnode.InnerText, tmp) Then
-                    Me._diveStatus = tmp
+                If [Enum].TryParse(Of DiveStatus)(xmlnode.InnerText, status) Then
+                    Me._diveStatus = status
                 Else
                     Me._XmlLoadingFailed = True
                 End If
