@@ -194,8 +194,7 @@ Public MustInherit Class Planning : Inherits DiveProfile
             ' read-only view of the live list: callers see later adds and removes, but changes
             ' must go through DefaultEditor_AddLevel and DefaultEditor_RemoveLevel.
             If CustomIsSelected Then
-                Dim ret As New List(Of MultiLevel)
-                Return ret.AsReadOnly
+                Return (New List(Of MultiLevel)).AsReadOnly
             Else
                 Return _default_multileveldive_targets.AsReadOnly
             End If
@@ -267,9 +266,9 @@ Public MustInherit Class Planning : Inherits DiveProfile
             ' The index is taken before the Add, so the recompute is passed the index of the
             ' target that came before the new one. With the seeded first target present, this
             ' index is at least 0.
-            Dim lvlcnt As Integer = _default_multileveldive_targets.Count - 1
+            Dim lastindex As Integer = _default_multileveldive_targets.Count - 1
             _default_multileveldive_targets.Add(newlevel)
-            ScheduleEditor.ComputeOutputs_L3_FromMultilevelData(lvlcnt, True)
+            ScheduleEditor.ComputeOutputs_L3_FromMultilevelData(lastindex, True)
             NotifyPropertyChanged("MultiLevelDive_Targets")
         End If
     End Sub
