@@ -133,13 +133,13 @@ Public Class DivePlanning
         SelbeTra.XmlUtilities.AppendChild(xmlDoc, node, Me._default_oxygenlevel, "Default_OxygenLevel")
         SelbeTra.XmlUtilities.AppendChild(xmlDoc, node, Me._default_multileveldive, "Default_MultiLevelDive")
         'Multi Level Dives
-        Dim deptvlvlnode As XmlElement = xmlDoc.CreateElement("AdditionalDepthLevels")
+        Dim levelsnode As XmlElement = xmlDoc.CreateElement("AdditionalDepthLevels")
         ' All targets are written even when multilevel is off, and loading reads them back
         ' whatever the flag says.
         For Each Lvl In _default_multileveldive_targets
-            deptvlvlnode.AppendChild(Lvl.CreateXmlNode(xmlDoc, "DepthLevel"))
+            levelsnode.AppendChild(Lvl.CreateXmlNode(xmlDoc, "DepthLevel"))
         Next
-        node.AppendChild(deptvlvlnode)
+        node.AppendChild(levelsnode)
 
         'ScheduleEditor
         node.AppendChild(Me.ScheduleEditor.CreateXmlNode(xmlDoc, "ScheduleEditor"))
@@ -182,12 +182,12 @@ Public Class DivePlanning
 
         'Multi Level Dives
         Me._default_multileveldive = SelbeTra.XmlUtilities.LoadElement_Boolean(node, {"Default_MultiLevelDive", "MultiLevel", "MultiLevelDive"}, False)
-        Dim deptvlvlnode As XmlNode = node.SelectSingleNode("AdditionalDepthLevels")
-        If deptvlvlnode IsNot Nothing Then
-            Dim lvl As XmlNodeList
-            lvl = deptvlvlnode.SelectNodes("DepthLevel")
-            If lvl IsNot Nothing Then
-                For Each levelnode As XmlNode In lvl
+        Dim levelsnode As XmlNode = node.SelectSingleNode("AdditionalDepthLevels")
+        If levelsnode IsNot Nothing Then
+            Dim levelnodes As XmlNodeList
+            levelnodes = levelsnode.SelectNodes("DepthLevel")
+            If levelnodes IsNot Nothing Then
+                For Each levelnode As XmlNode In levelnodes
                     Dim newlvl As New MultiLevel(Me, levelnode)
                     ' Levels that fail to load are skipped. Unlike the template path, no
                     ' placeholder is added if none remain.
