@@ -234,10 +234,10 @@ Public Class DecoTableManager
         NotifyPropertyChanged("TreatmentTable")
         NotifyPropertyChanged("CustomSpeedAllowed")
     End Sub
-    Friend Sub LoadInputs(ByVal fam As TableFamily, ByVal du As DepthUnit, ByVal ta As String)
-        _family = fam
-        _unitifunspecified = du
-        _selectedtable = ta
+    Friend Sub LoadInputs(ByVal family As TableFamily, ByVal depthunit As DepthUnit, ByVal table As String)
+        _family = family
+        _unitifunspecified = depthunit
+        _selectedtable = table
 
         UpdateModule_FamilyDetail()
         UpdateModule_SelectedTable()

@@ -124,9 +124,9 @@ Public Class MultiLevel
             Dim index As Integer = Me.MultiLevelDive_Targets.IndexOf(Me)
             ' The previous (shallower) level's travel time depends on this depth, so recomputation
             ' starts one index earlier; index 0, or -1 when not in the list, starts at 0.
-            Dim tmppreviousIndex As Integer = If(index > 0, index - 1, 0)
+            Dim previousindex As Integer = If(index > 0, index - 1, 0)
             'Make that change reflect on previous levels (shallower).
-            Me.schededitor.ComputeOutputs_L3_FromMultilevelData(tmppreviousIndex, True)
+            Me.schededitor.ComputeOutputs_L3_FromMultilevelData(previousindex, True)
             'Notify on new depth assumed. 
             Me.NotifyPropertyChanged("Depth")
 			Me.NotifyPropertyChanged("Name")

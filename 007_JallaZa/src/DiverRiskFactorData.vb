@@ -430,19 +430,19 @@ Public Class ScheduleModifier_RiskFactors
         _bmiover30 = XmlUtilities.LoadElement_Boolean(node, "BMIOver30", False)
         _sedentary = XmlUtilities.LoadElement_Boolean(node, "Sedentary", False)
 
-        Dim sN = node.SelectSingleNode("Workload")
-        Dim WorkloadT As Workloads
-        If sN IsNot Nothing Then
-            If [Enum].TryParse(sN.InnerText, WorkloadT) Then
-                _workload = WorkloadT
+        Dim workloadnode = node.SelectSingleNode("Workload")
+        Dim workloadvalue As Workloads
+        If workloadnode IsNot Nothing Then
+            If [Enum].TryParse(workloadnode.InnerText, workloadvalue) Then
+                _workload = workloadvalue
             End If
         End If
 
-        Dim tcN = node.SelectSingleNode("ThermalComfort")
-        Dim TC As ThermalComforts
-        If tcN IsNot Nothing Then
-            If [Enum].TryParse(tcN.InnerText, TC) Then
-                _thermalcomfort = TC
+        Dim thermalnode = node.SelectSingleNode("ThermalComfort")
+        Dim thermalvalue As ThermalComforts
+        If thermalnode IsNot Nothing Then
+            If [Enum].TryParse(thermalnode.InnerText, thermalvalue) Then
+                _thermalcomfort = thermalvalue
             End If
         End If
     End Sub

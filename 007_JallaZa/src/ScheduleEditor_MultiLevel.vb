@@ -182,14 +182,14 @@ Partial Public Class ScheduleEditor_MultiLevel
 
 
             If tablemanager.Family = TableFamily.Norwegian Then
-                Dim Normal_n As Double = tablemanager.DivingTableData.GetScheduleBottomTimeValFromGroup(TableDepth, "N")
-                If Double.IsNaN(Normal_n) Or Double.IsNaN(Penality) Then
+                Dim ngrouptime As Double = tablemanager.DivingTableData.GetScheduleBottomTimeValFromGroup(TableDepth, "N")
+                If Double.IsNaN(ngrouptime) Or Double.IsNaN(Penality) Then
                     _NGroupLimit = Double.NaN
                     ShowRuleWarning(ruleerror4)
                 Else
                     ' Norwegian tables only: the time to reach group N at this depth, minus
                     ' the penalty. A negative value means the level starts beyond N.
-                    _NGroupLimit = Normal_n - Penality
+                    _NGroupLimit = ngrouptime - Penality
                     If _NGroupLimit < 0 Then
                         ShowRuleWarning(ruleerror5)
                     End If
