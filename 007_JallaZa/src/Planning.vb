@@ -882,22 +882,22 @@ Public MustInherit Class Planning : Inherits DiveProfile
                 '-Multilevel
             Else
                 ' For a multilevel dive the first level's limit is its no-decompression limit, and
-                ' the water ascent wt2 to the first target is taken out of it. Example: 30 to 21
-                ' at 9 per minute gives wt2 1, so with a limit of 40 and td 2 the bottom phase
-                ' ends 37 minutes after arrival.
+                ' the water ascenttime to the first target is taken out of it. Example: 30 to 21
+                ' at 9 per minute gives ascenttime 1, so with a limit of 40 and td 2 the bottom
+                ' phase ends 37 minutes after arrival.
                 Dim firstbt As Double = ScheduleEditor.FirstLevelSchedule.NoDLimit
                 If Not Double.IsNaN(firstbt) And Not Double.IsInfinity(firstbt) Then
-                    Dim depth2 As Double = ScheduleEditor.MultiLevelDive_ValidLevels.First.TableDepthVal
-                    If Not Double.IsNaN(depth2) Then
-                        Dim wt2 As Double = ((maxdepth - depth2) / DecoTableManager.FamilyDetail.WaterAscentSpeed)
-                        tend = lastenddate.AddMinutes(firstbt - td - wt2)
+                    Dim nextleveldepth As Double = ScheduleEditor.MultiLevelDive_ValidLevels.First.TableDepthVal
+                    If Not Double.IsNaN(nextleveldepth) Then
+                        Dim ascenttime As Double = ((maxdepth - nextleveldepth) / DecoTableManager.FamilyDetail.WaterAscentSpeed)
+                        tend = lastenddate.AddMinutes(firstbt - td - ascenttime)
                         Series_Max.AddPoint(tend.ToOADate, -maxdepth)
                         lastdepth = maxdepth
                         lastenddate = tend
                         For i As Integer = 0 To ScheduleEditor.MultiLevelDive_ValidLevels.Count - 1
                             Dim curlevel As MultiLevel = ScheduleEditor.MultiLevelDive_ValidLevels(i)
                             maxdepth = curlevel.TableDepthVal
-                            tend = lastenddate.AddMinutes(wt2)
+                            tend = lastenddate.AddMinutes(ascenttime)
                             Series_Max.AddPoint(tend.ToOADate, -maxdepth)
                             lastenddate = tend
                             ' Each level's time is the lower of its two limits. A NaN on either
@@ -909,9 +909,9 @@ Public MustInherit Class Planning : Inherits DiveProfile
                             End If
                             If Not Double.IsNaN(bt) And Not Double.IsInfinity(bt) Then
                                 If curlevel IsNot ScheduleEditor.MultiLevelDive_ValidLevels.Last Then
-                                    depth2 = ScheduleEditor.MultiLevelDive_ValidLevels(i + 1).TableDepthVal
-                                    If Not Double.IsNaN(depth2) Then
-                                        wt2 = ((maxdepth - depth2) / DecoTableManager.FamilyDetail.WaterAscentSpeed)
+                                    nextleveldepth = ScheduleEditor.MultiLevelDive_ValidLevels(i + 1).TableDepthVal
+                                    If Not Double.IsNaN(nextleveldepth) Then
+                                        ascenttime = ((maxdepth - nextleveldepth) / DecoTableManager.FamilyDetail.WaterAscentSpeed)
                                     Else
                                         '-Error
                                         Exit Sub
@@ -919,12 +919,12 @@ Public MustInherit Class Planning : Inherits DiveProfile
                                 Else
                                     ' The last level has no ascent after it, so its whole limit is
                                     ' spent at depth.
-                                    wt2 = 0
+                                    ascenttime = 0
                                 End If
                                 ' The ascent to the next level is taken out of this level's time
                                 ' and drawn as the next pass's first point. Example: a limit of 20
-                                ' with wt2 1 stays 19 minutes at depth, then rises.
-                                tend = lastenddate.AddMinutes(bt - wt2)
+                                ' with ascenttime 1 stays 19 minutes at depth, then rises.
+                                tend = lastenddate.AddMinutes(bt - ascenttime)
                                 Series_Max.AddPoint(tend.ToOADate, -maxdepth)
                                 lastenddate = tend
                                 lastdepth = maxdepth
