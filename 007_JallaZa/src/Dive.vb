@@ -676,35 +676,35 @@ Public Class Dive
     ''' and repetitive and risk data are flattened into this element.
     ''' </summary>
     Public Function CreateXmlNode(xmlDoc As XmlDocument, nodename As String) As XmlElement Implements IXmlObject.CreateXmlNode
-        Dim dlvl As XmlElement = xmlDoc.CreateElement(nodename)
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.OxygenLevel, "OxygenLevel")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.MultiLevelDive, "MultiLevelDive")
-        Dim molvl As XmlElement = xmlDoc.CreateElement("AdditionalDepthLevels")
+        Dim divenode As XmlElement = xmlDoc.CreateElement(nodename)
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.OxygenLevel, "OxygenLevel")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.MultiLevelDive, "MultiLevelDive")
+        Dim levelsnode As XmlElement = xmlDoc.CreateElement("AdditionalDepthLevels")
         For Each ml As MultiLevel In Me.MultiLevelDive_Targets
-            molvl.AppendChild(ml.CreateXmlNode(xmlDoc, "DepthLevel"))
+            levelsnode.AppendChild(ml.CreateXmlNode(xmlDoc, "DepthLevel"))
         Next
-        dlvl.AppendChild(molvl)
-        dlvl.AppendChild(Me.ScheduleEditor.CreateXmlNode(xmlDoc, "ScheduleEditor"))
-        dlvl.AppendChild(Me.DecoTableManager.CreateXmlNode(xmlDoc, "DecoTableManager"))
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.DiveStatus, "DiveStatus")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.DecoStepIndex, "DecoStepIndex")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.DiveStartedTime, "DiveStartedTime")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.BottomReachedTime, "BottomReachedTime")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.AscentStartedTime, "AscentStartedTime")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.SurfaceReachedTime, "SurfaceReachedTime")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.MaxWaterDeltaP, "MaxWaterDeltaP")
+        divenode.AppendChild(levelsnode)
+        divenode.AppendChild(Me.ScheduleEditor.CreateXmlNode(xmlDoc, "ScheduleEditor"))
+        divenode.AppendChild(Me.DecoTableManager.CreateXmlNode(xmlDoc, "DecoTableManager"))
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.DiveStatus, "DiveStatus")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.DecoStepIndex, "DecoStepIndex")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.DiveStartedTime, "DiveStartedTime")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.BottomReachedTime, "BottomReachedTime")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.AscentStartedTime, "AscentStartedTime")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.SurfaceReachedTime, "SurfaceReachedTime")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.MaxWaterDeltaP, "MaxWaterDeltaP")
         If Me.Planning IsNot Nothing Then
-            dlvl.AppendChild(Me.Planning.CreateXmlNode(xmlDoc, "Planning"))
+            divenode.AppendChild(Me.Planning.CreateXmlNode(xmlDoc, "Planning"))
         End If
-        dlvl.AppendChild(Me.SelectedDecoSchedule.CreateXmlNode(xmlDoc, "SelectedDecoSchedule"))
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.RepetitiveData.LastSurfaceReached, "LastSurfaceReached")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.RepetitiveData.LastGroup, "LastGroup")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.RepetitiveData.LastBottomTime, "LastBottomTime")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.RepetitiveData.LastDeltaP, "LastDeltaP")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.DiverRiskFactors.AgeOver50, "AgeOver50")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.DiverRiskFactors.BmiOver30, "BmiOver30")
-        XmlUtilities.AppendChild(xmlDoc, dlvl, Me.DiverRiskFactors.Sedentary, "Sedentary")
-        Return dlvl
+        divenode.AppendChild(Me.SelectedDecoSchedule.CreateXmlNode(xmlDoc, "SelectedDecoSchedule"))
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.RepetitiveData.LastSurfaceReached, "LastSurfaceReached")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.RepetitiveData.LastGroup, "LastGroup")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.RepetitiveData.LastBottomTime, "LastBottomTime")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.RepetitiveData.LastDeltaP, "LastDeltaP")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.DiverRiskFactors.AgeOver50, "AgeOver50")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.DiverRiskFactors.BmiOver30, "BmiOver30")
+        XmlUtilities.AppendChild(xmlDoc, divenode, Me.DiverRiskFactors.Sedentary, "Sedentary")
+        Return divenode
     End Function
     
     ''' <summary>
@@ -746,8 +746,8 @@ Public Class Dive
             If xmlnode IsNot Nothing Then
                 Dim nodelist As XmlNodeList = xmlnode.SelectNodes("DepthLevel")
                 If nodelist IsNot Nothing Then
-                    For Each anode As XmlNode In nodelist
-                        Dim lvl As New MultiLevel(Me, anode)
+                    For Each levelnode As XmlNode In nodelist
+                        Dim lvl As New MultiLevel(Me, levelnode)
                         ' Levels that fail to load are dropped without failing the whole dive.
                         If (Not lvl.XmlLoadingFailed) Then
                             Me._multileveldive_targets.Add(lvl)
