@@ -4,7 +4,7 @@ Imports System.Xml
 ''' Both constructors end the same way. They apply the current table once, then subscribe to
 ''' TableChanged.
 ''' </summary>
-Public Class DivePlanning
+Partial Public Class DivePlanning
     Inherits Planning
     Implements SelbeTra.IXmlObject
 

@@ -13,7 +13,7 @@ Imports ZalviRio
 ''' A dive plan with two modes: table-driven defaults (depth, bottom time, oxygen, optional
 ''' extra levels) or a custom schedule. parentdive is Nothing for a standalone plan.
 ''' </summary>
-Public Class DivePlanning
+Partial Public Class DivePlanning
     Inherits DiveProfile
 
     Private _default_depth As Double = 0.0
